@@ -1,0 +1,385 @@
+Imports System.IO
+Imports System.Runtime.Serialization
+Imports System.ServiceModel
+
+''' <summary>
+''' Int32.MaxValue lifts the serializer's default cap on objects per message, so large reports with
+''' long action, goal and puck position lists are not rejected for their size.
+''' </summary>
+<ServiceBehavior(MaxItemsInObjectGraph:=2147483647)>
+Public Class EvroRia
+    Implements iEvroRia
+
+#Region "fields_nested_service_behavior"
+
+#End Region
+
+#Region "fields service_interface"
+
+
+#End Region
+
+#Region "interface_implementation"
+
+    Private Shared lastKnownGoodGR As CompleteGameReport
+    Private Shared SFS_LOCAL_LASTCHANGE As String
+    Private watcherEGA As System.IO.FileSystemWatcher
+    ''' <summary>
+    ''' This is declared As Object, so the For Each in getPersonData binds late to the list.
+    ''' </summary>
+    Private _allPersons As Object = New List(Of clsTransferData)()
+    Private Shared monitorobj As New Object()
+    Private SFS_LOCAL_MEMSTREAM As MemoryStream
+
+
+    Public Function getGamesOfLeague(customerID As Integer, userPWD As String, leagueID As Integer) As clsAllGames Implements iEvroRia.getGamesOfLeague
+        Dim games As clsAllGames = New clsAllGames(customerID, userPWD, leagueID)
+        Return games
+    End Function
+
+    Public Function getGamesOfLeagueDateOnly(customerID As Integer, userPWD As String, leagueID As Integer, datum As String) As clsAllGames Implements iEvroRia.getGamesOfLeagueDateOnly
+        Dim games As clsAllGames = New clsAllGames(customerID, userPWD, leagueID, datum)
+        Return games
+    End Function
+
+    Public Function getGamesOfLeagueGameDayOnly(customerID As Integer, userPWD As String, leagueID As Integer, gameday As Integer) As List(Of clsSingleGameQuick) Implements iEvroRia.getGamesOfLeagueGameDayOnly
+        Return INTERNALgetGamesOfLeagueGameDayOnly(customerID, userPWD, leagueID, gameday)
+    End Function
+
+    Public Function getTeamsOfLeague(customerID As Integer, userPWD As String, leagueID As Integer) As clsAllTeams Implements iEvroRia.getTeamsOfLeague
+        ' Selection mode 0 is passed, the same as getTeamsOfLeagueSortable with selectionMode 0.
+        Dim teams As clsAllTeams = New clsAllTeams(customerID, userPWD, 0, leagueID, 0, 0)
+        Return teams
+    End Function
+
+    Public Function getTeamsOfLeagueSortable(customerID As Integer, userPWD As String, leagueID As Integer, selectionMode As Integer) As clsAllTeams Implements iEvroRia.getTeamsOfLeagueSortable
+        Dim teams As clsAllTeams = New clsAllTeams(customerID, userPWD, selectionMode, leagueID, 0, 0)
+        Return teams
+    End Function
+
+    Public Function getLeagueStandings(customerID As Integer, userPWD As String, divisionID As Integer) As clsAllTeams Implements iEvroRia.getLeagueStandings
+        ' Standings use selection mode 1 and pass the division id in the same slot that
+        ' getTeamsOfLeagueSortable uses for the league id.
+        Dim teams As clsAllTeams = New clsAllTeams(customerID, userPWD, 1, divisionID, 0, 0)
+        Return teams
+    End Function
+
+    Public Function getLeagueTable(customerID As Integer, userPWD As String, divisionID As Integer, gameday As Integer, AllHomeAway As Integer, compareDay As Integer) As List(Of clsSingleTeam) Implements iEvroRia.getLeagueTable
+        Return getTableOfLeague(customerID, userPWD, divisionID, gameday, AllHomeAway, compareDay)
+    End Function
+
+    Public Function getLeagueTableFromToGameday(customerID As Integer, userPWD As String, divisionID As Integer, gamedayFrom As Integer, gamedayTo As Integer, AllHomeAway As Integer) As List(Of clsSingleTeam) Implements iEvroRia.getLeagueTableFromToGameday
+        Return getTableOfLeagueFromToGameday(customerID, userPWD, divisionID, gamedayFrom, gamedayTo, AllHomeAway)
+    End Function
+
+    Public Function getPlayersOfTeamOfLeague(customerID As Integer, userPWD As String, leagueID As Integer, teamID As Integer) As clsAllPlayers Implements iEvroRia.getPlayersOfTeamOfLeague
+        Dim players As clsAllPlayers = New clsAllPlayers(customerID, userPWD, 0, teamID, leagueID, 0)
+        Return players
+    End Function
+
+    Public Function lastCompletedGameDay(customerID As Integer, userPWD As String, divisionID As Integer) As Integer Implements iEvroRia.lastCompletedGameDay
+        Return INTERNALlastCompletedGameDay(customerID, userPWD, divisionID)
+    End Function
+
+    Public Function getPlayersHiScores(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, positionLimit As Integer, showPlayersWithZeroGames As Integer) As List(Of clsPlayerHiScore) Implements iEvroRia.getPlayersHiScores
+        ' makeHiScoreList takes the position limit before the season limit, so the order here
+        ' differs from this method's own parameters. Sort parameter 0 is passed for the unsorted
+        ' call.
+        Return makeHiScoreList(customerID, userPWD, leagueID, positionLimit, seasonLimit, showPlayersWithZeroGames, 0)
+    End Function
+
+    Public Function getPlayersHiScoresSorted(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, positionLimit As Integer, showPlayersWithZeroGames As Integer, sortParam As Integer) As List(Of clsPlayerHiScore) Implements iEvroRia.getPlayersHiScoresSorted
+        Return makeHiScoreList(customerID, userPWD, leagueID, positionLimit, seasonLimit, showPlayersWithZeroGames, sortParam)
+    End Function
+
+    Public Function getPlayersSYTAVIOHiScoresSorted(customerID As Integer, userPWD As String, seasonLimit As Integer, positionLimit As Integer, showPlayersWithZeroGames As Integer, sortParam As Integer) As List(Of clsPlayerHiScore) Implements iEvroRia.getPlayersSYTAVIOHiScoresSorted
+        Return makeSYTAVIOHiScoreList(customerID, userPWD, seasonLimit, positionLimit, showPlayersWithZeroGames, sortParam)
+    End Function
+
+    Public Function getFeverValues(customerID As Integer, userPWD As String, divID As Integer, AllHomeAway As Integer) As List(Of clsSingleTeamFeverValues) Implements iEvroRia.getFeverValues
+        Return INTERNALgetFeverValues(customerID, userPWD, divID, AllHomeAway)
+    End Function
+
+    Public Function getOnlineScoringData(customerID As Integer, userPWD As String, gameID As Integer) As clsSingleGame Implements iEvroRia.getOnlineScoringData
+        ' Returns Nothing for every input, so clients receive a null result.
+        Return Nothing
+    End Function
+
+    Public Function getSinglePlayerDataTopscorer(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, pid As Integer) As clsPlayerHiScore Implements iEvroRia.getSinglePlayerDataTopscorer
+        Dim PlayerScorerData As clsPlayerHiScore
+        Return Nothing
+    End Function
+
+    Public Function getEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterPhase As String) As List(Of clsEncounterData) Implements iEvroRia.getEncounterData
+        Dim EncounterData As List(Of clsEncounterData)
+        Return Nothing
+    End Function
+
+    Public Function getSingleEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As clsEncounterData Implements iEvroRia.getSingleEncounterData
+        Dim EncounterData As clsEncounterData
+        Return Nothing
+    End Function
+
+    Public Function getGamesFromEncounter(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As List(Of clsSingleGameQuick) Implements iEvroRia.getGamesFromEncounter
+        Dim EncounterData As List(Of clsSingleGameQuick)
+        Return Nothing
+    End Function
+
+    Public Function configureWebservice(lesen As Boolean, daten As String, code As String) As String Implements iEvroRia.configureWebservice
+        ' A call with any other code gets ERROR back before the settings file is touched.
+        If code <> "CONFIGURATION_CODE_PLACEHOLDER" Then
+            Return "ERROR"
+        End If
+        Dim result As String = "?"
+        If lesen = False Then
+            Try
+                ' False as the last argument replaces the whole file instead of appending to it.
+                My.Computer.FileSystem.WriteAllText("C:\Inetpub\LocalUser\gamereporter\gamereport-settings.txt", daten, False)
+                result = "OK"
+            Catch ex As System.Exception
+                ' Write and read failures come back as the text ERROR, not as service faults.
+                result = "ERROR"
+            End Try
+
+        ElseIf lesen = True Then
+            Try
+                ' The whole file text is returned unchanged.
+                result = My.Computer.FileSystem.ReadAllText("C:\Inetpub\LocalUser\gamereporter\gamereport-settings.txt")
+            Catch ex As Exception
+                result = "ERROR"
+            End Try
+
+        End If
+        Return result
+    End Function
+
+    Public Function getSinglePlayerDataSYTAVIO(customerID As Integer, userPWD As String, seasonID As Integer, pid As Integer) As clsPlayerHiScore Implements iEvroRia.getSinglePlayerDataSYTAVIO
+        Return INTERNALgetSinglePlayerDataSYTAVIO(customerID, userPWD, seasonID, pid)
+    End Function
+
+    ''' <summary>
+    ''' Returns True for every report, and the report is not kept.
+    ''' </summary>
+    Public Function uploadCGR(cgr As CompleteGameReport) As Boolean Implements iEvroRia.uploadCGR
+
+        Return True
+
+    End Function
+
+    Public Function getCGR() As CompleteGameReport Implements iEvroRia.getCGR
+        Return Nothing
+    End Function
+
+    Public Function getCGRAtGameTimeSek(currentGameTimeSek As Integer) As CompleteGameReport Implements iEvroRia.getCGRAtGameTimeSek
+        Return Nothing
+    End Function
+
+#End Region
+
+    'file change notification
+    Private Sub egrepFileChanged()
+        System.Threading.Monitor.Enter(Me)
+        ' Any change to a watched file discards the cached report, which is shared by all
+        ' instances.
+        lastKnownGoodGR = Nothing
+        System.Threading.Monitor.Exit(Me)
+    End Sub
+
+#Region "construction"
+
+    Public Sub New()
+        Dim path As String = "c:\inetpub\LocalUser\gamereporter\gamereport-ega.xml"
+        Dim fi As New FileInfo(path)
+        ' The path is used only for its directory. FileSystemWatcher throws ArgumentException if
+        ' that directory does not exist, so the service cannot be constructed without it. Only
+        ' changes to files ending in -ega.xml are reported.
+        watcherEGA = New FileSystemWatcher(fi.Directory.FullName, "*-ega.xml")
+        watcherEGA.EnableRaisingEvents = True
+        ' The handler takes no parameters. Visual Basic relaxed delegate conversion still binds it
+        ' to the Changed event, and the sender and event arguments are dropped. Events arrive on a
+        ' thread-pool thread, not on a request thread.
+        AddHandler watcherEGA.Changed, AddressOf egrepFileChanged
+    End Sub
+
+#End Region
+
+#Region "own_methods"
+
+    Public Function makeHiScoreList(_customerID As Integer, _userPWD As String, _leagueID As Integer, _positionLimit As Integer, _seasonLimit As Integer, showPlayersWithZeroGames As Integer, sortParam As Integer) As List(Of clsPlayerHiScore)
+        Return Nothing
+    End Function
+
+    Private Function getPersonData(id As Integer) As clsTransferData
+        For Each ps As clsTransferData In _allPersons
+            If ps.id = id Then
+                Return ps
+            End If
+        Next
+        ' A missing id yields a new empty clsTransferData, never Nothing. With duplicate ids the
+        ' first match wins.
+        Return New clsTransferData()
+    End Function
+
+    Public Function makeSYTAVIOHiScoreList(_customerID As Integer, _userPWD As String, _seasonID As Integer, _positionLimit As Integer, showPlayersWithZeroGames As Integer, sortParam As Integer) As List(Of clsPlayerHiScore)
+
+        Return Nothing
+
+    End Function
+
+    Public Function INTERNALgetSinglePlayerDataSYTAVIO(_customerID As Integer, _userPWD As String, _seasonID As Integer, pid As Integer) As clsPlayerHiScore
+        Return Nothing
+    End Function
+
+    Private Function getTableOfLeague(_customerID As Integer, _userPWD As String, divid As Integer, gameday As Integer, AllHomeAway As Integer, compareDay As Integer) As List(Of clsSingleTeam)
+
+        Return Nothing
+
+    End Function
+
+    Private Function getTableOfLeagueFromToGameday(_customerID As Integer, _userPWD As String, divid As Integer, gamedayFrom As Integer, gamedayTo As Integer, AllHomeAway As Integer) As List(Of clsSingleTeam)
+
+        Return Nothing
+
+    End Function
+
+    Private Function getClsSingleTeam(liste As List(Of clsSingleTeam), teamid As Integer) As clsSingleTeam
+        For Each stm As clsSingleTeam In liste
+            If stm.teamid = teamid Then
+                Return stm
+            End If
+        Next
+        ' Unlike the clsAllGames lookups, a missing team id yields Nothing here. With duplicate
+        ' ids the first match wins.
+        Return Nothing
+    End Function
+
+    Private Function INTERNALlastCompletedGameDay(_customerID As Integer, _userPWD As String, divisionID As Integer) As Integer
+
+        Return 0
+
+    End Function
+
+    Private Function INTERNALgetGamesOfLeagueGameDayOnly(customerID As Integer, userPWD As String, leagueID As Integer, gameDay As Integer) As List(Of clsSingleGameQuick)
+
+        Return Nothing
+
+    End Function
+
+    Private Function INTERNALgetFeverValues(customerID As Integer, userPWD As String, divID As Integer, AllHomeAway As Integer) As List(Of clsSingleTeamFeverValues)
+
+        Return Nothing
+
+    End Function
+
+#End Region
+
+#Region "localmethods"
+
+
+#End Region
+
+
+#Region "fields service-class"
+#End Region
+
+End Class
+
+<DataContract()>
+Public Class clsAllGames
+
+#Region "fields"
+    Private _customerID As Integer
+    Private _userPWD As String
+    Private _leagueID As Integer
+
+    Private _allTeams As List(Of clsTransferData)
+    Private _allDivisions As List(Of clsTransferData)
+    Private _allLocations As List(Of clsTransferData)
+    Private _allEncounters As List(Of clsTransferData)
+#End Region
+
+    ''' <summary>
+    ''' Only allGames is a data member. The ids and the lookup lists are private and are not
+    ''' serialized.
+    ''' </summary>
+    <DataMember()>
+    Public allGames As List(Of clsSingleGame)
+
+    Private Function fill(datum As String) As Boolean
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' This is the form without a date. The four-argument constructor passes datum through to fill
+    ''' instead.
+    ''' </summary>
+    Public Sub New(customerID As Integer, userPWD As String, leagueID As Integer)
+        _customerID = customerID
+        _userPWD = userPWD
+        _leagueID = leagueID
+
+        allGames = New List(Of clsSingleGame)()
+        allGames.Clear()
+
+        _allTeams = New List(Of clsTransferData)()
+        _allDivisions = New List(Of clsTransferData)()
+        _allLocations = New List(Of clsTransferData)()
+        _allEncounters = New List(Of clsTransferData)()
+        fill("")
+    End Sub
+
+    Public Sub New(customerID As Integer, userPWD As String, leagueID As Integer, datum As String)
+        _customerID = customerID
+        _userPWD = userPWD
+        _leagueID = leagueID
+
+        allGames = New List(Of clsSingleGame)()
+        allGames.Clear()
+
+        _allTeams = New List(Of clsTransferData)()
+        _allDivisions = New List(Of clsTransferData)()
+        _allLocations = New List(Of clsTransferData)()
+        _allEncounters = New List(Of clsTransferData)()
+        fill(datum)
+    End Sub
+
+    ''' <summary>
+    ''' Each of these lookups scans its list and returns a new empty clsTransferData when the id is
+    ''' absent, so callers never receive Nothing.
+    ''' </summary>
+    Private Function getTeamData(id As Integer) As clsTransferData
+        For Each ps As clsTransferData In _allTeams
+            If ps.id = id Then
+                Return ps
+            End If
+        Next
+        Return New clsTransferData()
+    End Function
+
+    Private Function getEncounterData(id As Integer) As clsTransferData
+        For Each ps As clsTransferData In _allEncounters
+            If ps.id = id Then
+                Return ps
+            End If
+        Next
+        Return New clsTransferData()
+    End Function
+
+    Private Function getDivisionData(id As Integer) As clsTransferData
+        For Each ps As clsTransferData In _allDivisions
+            If ps.id = id Then
+                Return ps
+            End If
+        Next
+        Return New clsTransferData()
+    End Function
+
+    Private Function getLocationData(id As Integer) As clsTransferData
+        For Each ps As clsTransferData In _allLocations
+            If ps.id = id Then
+                Return ps
+            End If
+        Next
+        Return New clsTransferData()
+    End Function
+End Class

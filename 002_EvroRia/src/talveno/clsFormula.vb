@@ -117,7 +117,7 @@ Public Class clsFormula
         If sString.Length = 3 Then ausgabe = sString.Substring(0, 1) & ":" & sString.Substring(1, 2)
 
         If sString.Length = 4 Then ausgabe = sString.Substring(1, 1) & ":" & sString.Substring(sString.Length - 2, 2)
-        If sString.Length > 4 Then ausgabe = sString.Substring(1, sString.Length - 2) & ":" & sString.Substring(sString.Length - 2, 2)
+        If sString.Length > 4 Then ausgabe = sString.Substring(0, sString.Length - 2) & ":" & sString.Substring(sString.Length - 2, 2)
 
         Return ausgabe
     End Function
@@ -215,7 +215,7 @@ Public Class clsFormula
         If ovtNum > 0 Then
             If (sec - (periodNum * periodLengthSec)) >= 0 Then period = 11
             For j = 12 To 98
-                If (sec - (periodNum * periodLengthSec)) >= (ovtLengthSec * (j - 10)) Then period += 1
+                If (sec - (periodNum * periodLengthSec)) >= (ovtLengthSec * (j - 11)) Then period += 1
             Next
             If hasGWS = False Then
                 If period > 10 + ovtNum Then period = 10 + ovtNum

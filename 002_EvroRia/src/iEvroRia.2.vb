@@ -13,7 +13,7 @@ Public Interface iEvroRia
     ''' which is why the client contracts declare clsSingleGameQuick().
     ''' </summary>
     <OperationContract()>
-    Function getGamesOfLeagueGameDayOnly(customerID As Integer, userPWD As String, leagueID As Integer, ByVal gameday As Integer) As List(Of EvroRia.clsSingleGameQuick)
+    Function getGamesOfLeagueGameDayOnly(customerID As Integer, userPWD As String, leagueID As Integer, ByVal gameday As Integer) As List(Of Global.EvroRia.clsSingleGameQuick)
     ' getTeams: liefert alle Teams einer Liga mit betreuern, Ibts, Stadion
     <OperationContract()> Function getTeamsOfLeague(customerID As Integer, userPWD As String, leagueID As Integer) As clsAllTeams
     <OperationContract()>
@@ -31,10 +31,10 @@ Public Interface iEvroRia
     ' compareDay = -1 keinen Vergleich
     ' compareday >= 0 Vergleich von "heute" mit z.B. "letzten Spieltag"
     <OperationContract()>
-    Function getLeagueTable(customerID As Integer, userPWD As String, divisionID As Integer, gameday As Integer, AllHomeAway As Integer, compareDay As Integer) As List(Of EvroRia.clsSingleTeam)
+    Function getLeagueTable(customerID As Integer, userPWD As String, divisionID As Integer, gameday As Integer, AllHomeAway As Integer, compareDay As Integer) As List(Of Global.EvroRia.clsSingleTeam)
     ' liefert LeagueTable von einz,gameday bis twogameday
     <OperationContract()>
-    Function getLeagueTableFromToGameday(customerID As Integer, userPWD As String, divisionID As Integer, gamedayFrom As Integer, gamedayTo As Integer, AllHomeAway As Integer) As List(Of EvroRia.clsSingleTeam)
+    Function getLeagueTableFromToGameday(customerID As Integer, userPWD As String, divisionID As Integer, gamedayFrom As Integer, gamedayTo As Integer, AllHomeAway As Integer) As List(Of Global.EvroRia.clsSingleTeam)
 
     <OperationContract()>
     Function lastCompletedGameDay(customerID As Integer, userPWD As String, divisionID As Integer) As Integer
@@ -58,7 +58,7 @@ Public Interface iEvroRia
 
     ' 01.03.2022 Top-10-Punktescorer
     <OperationContract()>
-    Function getPlayersHiScores(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, positionLimit As Integer, showPlayersWithZeroGames As Integer) As List(Of EvroRia.clsPlayerHiScore)
+    Function getPlayersHiScores(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, positionLimit As Integer, showPlayersWithZeroGames As Integer) As List(Of Global.EvroRia.clsPlayerHiScore)
 
     ''' <summary>
     ''' Unlike getPlayersHiScoresSorted this takes no leagueID. WCF allows no overloads within one
@@ -74,7 +74,7 @@ Public Interface iEvroRia
     '    Webservice-Software passieren - wir brauchen eine Checkbox für "das Spiel ist für das online-Scoring freigegeben")
     ' leagueID > 0 wir interessieren uns für unser eigenes Plugin, d.h. wir müssen nicht nur DB, sondern auch startparamaters checken
     <OperationContract()>
-    Function getPlayersHiScoresSorted(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, positionLimit As Integer, showPlayersWithZeroGames As Integer, sortParam As Integer) As List(Of EvroRia.clsPlayerHiScore)
+    Function getPlayersHiScoresSorted(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, positionLimit As Integer, showPlayersWithZeroGames As Integer, sortParam As Integer) As List(Of Global.EvroRia.clsPlayerHiScore)
     ' getOnlineScoringData: gameID --> Onlinescoring-Start-Daten: Liga, Team1, Team2
     <OperationContract()>
     Function getOnlineScoringData(customerID As Integer, userPWD As String, gameID As Integer) As clsSingleGame
@@ -102,10 +102,10 @@ Public Interface iEvroRia
 
 
     <OperationContract()>
-    Function getEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterPhase As String) As List(Of EvroRia.clsEncounterData)
+    Function getEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterPhase As String) As List(Of Global.EvroRia.clsEncounterData)
 
     <OperationContract()>
-    Function getSingleEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As EvroRia.clsEncounterData
+    Function getSingleEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As Global.EvroRia.clsEncounterData
     <OperationContract()>
-    Function getGamesFromEncounter(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As List(Of EvroRia.clsSingleGameQuick)
+    Function getGamesFromEncounter(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As List(Of Global.EvroRia.clsSingleGameQuick)
 End Interface

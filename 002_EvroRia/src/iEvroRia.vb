@@ -488,4 +488,727 @@ Public Class clsThreeStars
 End Class
 
 
+<System.Serializable(), DataContract()>
+Public Class clsAction
+    <DataMember()>
+    Public actiontype As String
+    <DataMember()>
+    Public aPlayedLeft As Boolean
+    <DataMember()>
+    Public currentScore As String
+    <DataMember()>
+    Public gametimeMS As Integer
+    <DataMember()>
+    Public GoalNetAreaAsForward As Integer
+    <DataMember()>
+    Public hasVideo As Boolean
+    <DataMember()>
+    Public id As Integer
+    <DataMember()>
+    Public playeridAway As Integer
+    <DataMember()>
+    Public playeridHome As Integer
+    <DataMember()>
+    Public PLAYFIELD_LONGSIDE_METERS As Integer
+    <DataMember()>
+    Public PLAYFIELD_SHORTSIDE_METERS As Integer
+    <DataMember()>
+    Public shottype As String
+    <DataMember()>
+    Public subtype As String
+    <DataMember()>
+    Public team As String
+    <DataMember()>
+    Public withError As Boolean
+    <DataMember()>
+    Public xp As Integer
+    <DataMember()>
+    Public yp As Integer
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsGamedata
+    <DataMember()>
+    Public Attendance As Integer
+    <DataMember()>
+    Public comment As String
+    <DataMember()>
+    Public createdBy As String
+    <DataMember()>
+    Public currentGameTime As String
+    <DataMember()>
+    Public currentGameTimeAsText As String
+    <DataMember()>
+    Public currentPeriod As Integer
+    <DataMember()>
+    Public divisionID As Integer
+    <DataMember()>
+    Public eventName As String
+    <DataMember()>
+    Public gameEndPeriod As Integer
+    <DataMember()>
+    Public gameEndTimeSeconds As Integer
+    <DataMember()>
+    Public gameid As Integer
+    <DataMember()>
+    Public gamename As String
+    <DataMember()>
+    Public gameTieingGoalPlayerIDAway As Integer
+    <DataMember()>
+    Public gameTieingGoalPlayerIDHome As Integer
+    <DataMember()>
+    Public gameWinningGoalPlayerIDAway As Integer
+    <DataMember()>
+    Public gameWinningGoalPlayerIDHome As Integer
+    <DataMember()>
+    Public hasGWS As Boolean
+    <DataMember()>
+    Public lastActionGameTimeAsMMSS As String
+    <DataMember()>
+    Public overtimeLengthSec As Integer
+    <DataMember()>
+    Public overtimeNum As Integer
+    <DataMember()>
+    Public periodLengthSec As Integer
+    <DataMember()>
+    Public periodNum As Integer
+    <DataMember()>
+    Public PLAYFIELD_LONGSIDE_METERS As Integer
+    <DataMember()>
+    Public PLAYFIELD_SHORTSIDE_METERS As Integer
+    <DataMember()>
+    Public RealEnd1 As DateTime
+    <DataMember()>
+    Public RealEnd2 As DateTime
+    <DataMember()>
+    Public RealEnd3 As DateTime
+    <DataMember()>
+    Public RealEnd4 As DateTime
+    <DataMember()>
+    Public RealEndGWS As DateTime
+    <DataMember()>
+    Public RealEndOT As DateTime
+    <DataMember()>
+    Public RealGameEnd As DateTime
+    <DataMember()>
+    Public RealGameStart As DateTime
+    <DataMember()>
+    Public RealStart1 As DateTime
+    <DataMember()>
+    Public RealStart2 As DateTime
+    <DataMember()>
+    Public RealStart3 As DateTime
+    <DataMember()>
+    Public RealStart4 As DateTime
+    <DataMember()>
+    Public RealStartGWS As DateTime
+    <DataMember()>
+    Public RealStartOT As DateTime
+    <DataMember()>
+    Public ScheduledGameStart As DateTime
+    <DataMember()>
+    Public venueID As Integer
+    <DataMember()>
+    Public venueNameOnGR As String
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsGameOfficial
+    <DataMember()>
+    Public functionName As String
+    <DataMember()>
+    Public goffNr As Integer
+    <DataMember()>
+    Public goffPwd As String
+    <DataMember()>
+    Public personFirstName As String
+    <DataMember()>
+    Public personName As String
+    <DataMember()>
+    Public personNationOlympic As String
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsGameWinningShot
+    <DataMember()>
+    Public goalie As Integer
+    <DataMember()>
+    Public gwsShotOrder As Integer
+    <DataMember()>
+    Public hasScored As Boolean
+    <DataMember()>
+    Public id As Integer
+    <DataMember()>
+    Public isHomeTeam As Boolean
+    <DataMember()>
+    Public player As Integer
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsGKchange
+    <DataMember()>
+    Public gametime As Integer
+    <DataMember()>
+    Public jerseyNrAway As Integer
+    <DataMember()>
+    Public jerseyNrHome As Integer
+    <DataMember()>
+    Public timestamp As DateTime
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsGoal
+    <DataMember()>
+    Public assist2By As Integer
+    <DataMember()>
+    Public assistBy As Integer
+    <DataMember()>
+    Public timestamp As DateTime
+    <DataMember()>
+    Public extra1 As String
+    <DataMember()>
+    Public extra2 As String
+    <DataMember()>
+    Public gameStrength As Integer
+    <DataMember()>
+    Public gametime As Integer
+    <DataMember()>
+    Public GoalNetAreaAsForward As Integer
+    <DataMember()>
+    Public goalnr As Integer
+    <DataMember()>
+    Public id As Integer
+    <DataMember()>
+    Public isEmptyNet As Boolean
+    <DataMember()>
+    Public isGTG As Boolean
+    <DataMember()>
+    Public isGWG As Boolean
+    <DataMember()>
+    Public isOwnGoal As Boolean
+    <DataMember()>
+    Public isPShot As Boolean
+    <DataMember()>
+    Public newScore As String
+    <DataMember()>
+    Public np1 As Integer
+    <DataMember()>
+    Public np2 As Integer
+    <DataMember()>
+    Public np3 As Integer
+    <DataMember()>
+    Public np4 As Integer
+    <DataMember()>
+    Public np5 As Integer
+    <DataMember()>
+    Public np6 As Integer
+    <DataMember()>
+    Public playByPlayActionID As Integer
+    <DataMember()>
+    Public pp1 As Integer
+    <DataMember()>
+    Public pp2 As Integer
+    <DataMember()>
+    Public pp3 As Integer
+    <DataMember()>
+    Public pp4 As Integer
+    <DataMember()>
+    Public pp5 As Integer
+    <DataMember()>
+    Public pp6 As Integer
+    <DataMember()>
+    Public scoredBy As Integer
+    <DataMember()>
+    Public scoredByHomeTeam As Boolean
+    <DataMember()>
+    Public scoringDistance As Integer
+    <DataMember()>
+    Public scoringZoneSeenFromGK As Integer
+    <DataMember()>
+    Public shottype As String
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsPenalty
+    <DataMember()>
+    Public alreadyCountedDown As Boolean
+    <DataMember()>
+    Public alreadyCountedUp As Boolean
+    <DataMember()>
+    Public calcEndTime As Integer = -1
+    <DataMember()>
+    Public calcStartTime As Integer = -1
+    <DataMember()>
+    Public endtime As Integer
+    <DataMember()>
+    Public gametime As Integer
+    <DataMember()>
+    Public hasBeenAdded As Boolean
+    <DataMember()>
+    Public id As Integer
+    <DataMember()>
+    Public influencesGS As Boolean
+    <DataMember()>
+    Public isCoincidentalDown As Boolean
+    <DataMember()>
+    Public isCoincidentalUp As Boolean
+    <DataMember()>
+    Public isHomeTeam As Boolean
+    <DataMember()>
+    Public isSearchSource As Boolean
+    <DataMember()>
+    Public kombiTyp As String
+    <DataMember()>
+    Public offender As Integer
+    <DataMember()>
+    Public partNr As Integer
+    <DataMember()>
+    Public penaltyLengthSeconds As Integer
+    <DataMember()>
+    Public penaltyType As String
+    <DataMember()>
+    Public pim As Integer
+    <DataMember()>
+    Public playByPlayActionID As Integer
+    <DataMember()>
+    Public servedBy As Integer
+    <DataMember()>
+    Public starttime As Integer
+    <DataMember()>
+    Public stufe As Integer
+    <DataMember()>
+    Public timestamp As DateTime
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsSinglePlayer
+    <DataMember()>
+    Public playerid As Integer
+    <DataMember()>
+    Public playerJerseyNr As Integer
+    <DataMember()>
+    Public playerAlternativeJerseyNr As Integer
+    <DataMember()>
+    Public academicTitle As String
+    <DataMember()>
+    Public addressCity As String
+    <DataMember()>
+    Public addressNationID As Integer
+    <DataMember()>
+    Public addressStreet As String
+    <DataMember()>
+    Public addressZipcode As String
+    <DataMember()>
+    Public assignmentEndDate As DateTime
+    <DataMember()>
+    Public assignmentStartDate As DateTime
+    <DataMember()>
+    Public assists As Integer
+    <DataMember()>
+    Public AssistsScoredAllPlayoffs As Integer
+    <DataMember()>
+    Public AssistsScoredAllSeasons As Integer
+    <DataMember()>
+    Public AssistsScoredThisFIN As Integer
+    <DataMember()>
+    Public AssistsScoredThisPlayoff As Integer
+    <DataMember()>
+    Public AssistsScoredThisQF As Integer
+    <DataMember()>
+    Public AssistsScoredThisRegularSeason As Integer
+    <DataMember()>
+    Public AssistsScoredThisSeason As Integer
+    <DataMember()>
+    Public AssistsScoredThisSF As Integer
+    <DataMember()>
+    Public averageScoringDistance As Double
+    <DataMember()>
+    Public captain As Boolean
+    <DataMember()>
+    Public college As String
+    <DataMember()>
+    Public dateOfBirth As DateTime
+    <DataMember()>
+    Public document1Exists As Boolean
+    <DataMember()>
+    Public document2Exists As Boolean
+    <DataMember()>
+    Public emailAddress As String
+    <DataMember()>
+    Public extra1 As String
+    <DataMember()>
+    Public extra2 As String
+    <DataMember()>
+    Public faceoffOpp As Integer
+    <DataMember()>
+    Public faceoffOppDefensiveZone As Integer
+    <DataMember()>
+    Public faceoffOppNeutralZone As Integer
+    <DataMember()>
+    Public faceoffOppOffensiveZone As Integer
+    <DataMember()>
+    Public faceoffSuccess As Integer
+    <DataMember()>
+    Public faceoffSucDefensiveZone As Integer
+    <DataMember()>
+    Public faceoffSucNeutralZone As Integer
+    <DataMember()>
+    Public faceoffSucOffensiveZone As Integer
+    <DataMember()>
+    Public federationPointValue As Integer
+    <DataMember()>
+    Public firstName As String
+    <DataMember()>
+    Public gameLicenseID As Integer
+    <DataMember()>
+    Public gameLicenseType As String
+    <DataMember()>
+    Public gameOfficialID As Integer
+    <DataMember()>
+    Public gamesLost As Integer
+    <DataMember()>
+    Public gamesPlayed As Integer
+    <DataMember()>
+    Public GamesPlayedAllPlayoffs As Integer
+    <DataMember()>
+    Public GamesPlayedAllSeasons As Integer
+    <DataMember()>
+    Public GamesPlayedThisFIN As Integer
+    <DataMember()>
+    Public GamesPlayedThisPlayoff As Integer
+    <DataMember()>
+    Public GamesPlayedThisQF As Integer
+    <DataMember()>
+    Public GamesPlayedThisRegularSeason As Integer
+    <DataMember()>
+    Public GamesPlayedThisSeason As Integer
+    <DataMember()>
+    Public GamesPlayedThisSF As Integer
+    <DataMember()>
+    Public gamesTied As Integer
+    <DataMember()>
+    Public gamesWon As Integer
+    <DataMember()>
+    Public gender As String
+    <DataMember()>
+    Public giveAways As Integer
+    <DataMember()>
+    Public giveawaysDefensiveZone As Integer
+    <DataMember()>
+    Public giveawaysNeutralZone As Integer
+    <DataMember()>
+    Public giveawaysOffensiveZone As Integer
+    <DataMember()>
+    Public goalAgainstAverage As Decimal
+    <DataMember()>
+    Public goalsAgainst As Integer
+    <DataMember()>
+    Public goalsReceivedNetArea1 As Integer
+    <DataMember()>
+    Public goalsReceivedNetArea2 As Integer
+    <DataMember()>
+    Public goalsReceivedNetArea3 As Integer
+    <DataMember()>
+    Public goalsReceivedNetArea4 As Integer
+    <DataMember()>
+    Public goalsReceivedNetArea5 As Integer
+    <DataMember()>
+    Public goalsReceivedNetArea6 As Integer
+    <DataMember()>
+    Public goalsReceivedNetArea7 As Integer
+    <DataMember()>
+    Public goalsReceivedNetArea8 As Integer
+    <DataMember()>
+    Public goalsReceivedNetArea9 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone0 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone1 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone2 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone3 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone4 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone5 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone6 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone7 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone8 As Integer
+    <DataMember()>
+    Public goalsReceivedRinkZone9 As Integer
+    <DataMember()>
+    Public goalsScored As Integer
+    <DataMember()>
+    Public GoalsScoredAllPlayoffs As Integer
+    <DataMember()>
+    Public GoalsScoredAllSeasons As Integer
+    <DataMember()>
+    Public goalsScoredNetArea1 As Integer
+    <DataMember()>
+    Public goalsScoredNetArea2 As Integer
+    <DataMember()>
+    Public goalsScoredNetArea3 As Integer
+    <DataMember()>
+    Public goalsScoredNetArea4 As Integer
+    <DataMember()>
+    Public goalsScoredNetArea5 As Integer
+    <DataMember()>
+    Public goalsScoredNetArea6 As Integer
+    <DataMember()>
+    Public goalsScoredNetArea7 As Integer
+    <DataMember()>
+    Public goalsScoredNetArea8 As Integer
+    <DataMember()>
+    Public goalsScoredNetArea9 As Integer
+    <DataMember()>
+    Public goalsScoredOnPowerPlay As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone0 As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone1 As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone2 As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone3 As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone4 As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone5 As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone6 As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone7 As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone8 As Integer
+    <DataMember()>
+    Public goalsScoredRinkZone9 As Integer
+    <DataMember()>
+    Public goalsScoredSlap As Integer
+    <DataMember()>
+    Public goalsScoredSnap As Integer
+    <DataMember()>
+    Public GoalsScoredThisFIN As Integer
+    <DataMember()>
+    Public GoalsScoredThisPlayoff As Integer
+    <DataMember()>
+    Public GoalsScoredThisQF As Integer
+    <DataMember()>
+    Public GoalsScoredThisRegularSeason As Integer
+    <DataMember()>
+    Public GoalsScoredThisSeason As Integer
+    <DataMember()>
+    Public GoalsScoredThisSF As Integer
+    <DataMember()>
+    Public goalsScoredTipped As Integer
+    <DataMember()>
+    Public goalsScoredWhileShortHanded As Integer
+    <DataMember()>
+    Public goalsScoredWrist As Integer
+    <DataMember()>
+    Public height As Integer
+    <DataMember()>
+    Public hitsClean As Integer
+    <DataMember()>
+    Public hitsPenalty As Integer
+    <DataMember()>
+    Public hitsTaken As Integer
+    <DataMember()>
+    Public isHomeTeam As Boolean
+    <DataMember()>
+    Public isStartingPlayer As Integer
+    <DataMember()>
+    Public isTeamBestAssistScorer As Boolean
+    <DataMember()>
+    Public isTeamBestBadBoy As Boolean
+    <DataMember()>
+    Public isTeamBestGoalScorer As Boolean
+    <DataMember()>
+    Public isTeamBestPointScorer As Boolean
+    <DataMember()>
+    Public isTransferCard As Boolean
+    <DataMember()>
+    Public jobDescription As String
+    <DataMember()>
+    Public lastchange As DateTime
+    <DataMember()>
+    Public lastName As String
+    <DataMember()>
+    Public LineupLine As Integer
+    <DataMember()>
+    Public numberOfPenalties As Integer
+    <DataMember()>
+    Public organiceLightPlayerID As Integer
+    <DataMember()>
+    Public penaltiesGAMI As Integer
+    <DataMember()>
+    Public penaltiesMAJOR As Integer
+    <DataMember()>
+    Public penaltiesMATCH As Integer
+    <DataMember()>
+    Public penaltiesMINOR As Integer
+    <DataMember()>
+    Public penaltiesMISC As Integer
+    <DataMember()>
+    Public penaltyMinutes As Integer
+    <DataMember()>
+    Public phoneNumber As String
+    <DataMember()>
+    Public PIMAllPlayoffs As Integer
+    <DataMember()>
+    Public PIMAllSeasons As Integer
+    <DataMember()>
+    Public PIMThisFIN As Integer
+    <DataMember()>
+    Public PIMThisPlayoff As Integer
+    <DataMember()>
+    Public PIMThisQF As Integer
+    <DataMember()>
+    Public PIMThisRegularSeason As Integer
+    <DataMember()>
+    Public PIMThisSeason As Integer
+    <DataMember()>
+    Public PIMThisSF As Integer
+    <DataMember()>
+    Public playedAsGK As Boolean
+    <DataMember()>
+    Public playedAsPrimaryGK As Boolean
+    <DataMember()>
+    Public playerdata As String
+    <DataMember()>
+    Public playerNationOlympic1 As String
+    <DataMember()>
+    Public playerNationOlympic2 As String
+    <DataMember()>
+    Public playingTime As Integer
+    <DataMember()>
+    Public plusMinus As Integer
+    <DataMember()>
+    Public points As Integer
+    <DataMember()>
+    Public positionAsString As String
+    <DataMember()>
+    Public PShotAttemptsEver As Integer
+    <DataMember()>
+    Public PShotAttemptsThisGame As Integer
+    <DataMember()>
+    Public PShotSuccessEver As Integer
+    <DataMember()>
+    Public PShotSuccessThisGame As Integer
+    <DataMember()>
+    Public registerDate As DateTime
+    <DataMember()>
+    Public savePercentage As Double
+    <DataMember()>
+    Public secondaryGameLicenseID As Integer
+    <DataMember()>
+    Public shifts As Integer
+    <DataMember()>
+    Public shootsOrCatches As String
+    <DataMember()>
+    Public shotsAgainst As Integer
+    <DataMember()>
+    Public shotsBlockedAsDefender As Integer
+    <DataMember()>
+    Public shotsBlockedByDefender As Integer
+    <DataMember()>
+    Public shotsMissed As Integer
+    <DataMember()>
+    Public shotsOnGoal As Integer
+    <DataMember()>
+    Public shotsSavedByGK As Integer
+    <DataMember()>
+    Public shotsSlap As Integer
+    <DataMember()>
+    Public shotsSnap As Integer
+    <DataMember()>
+    Public shotsTipped As Integer
+    <DataMember()>
+    Public shotsTotalIncludingMissedOrBlocked As Integer
+    <DataMember()>
+    Public shotsWrist As Integer
+    <DataMember()>
+    Public sogOnGameReport As Integer
+    <DataMember()>
+    Public specialPermission As Boolean
+    <DataMember()>
+    Public streakColdBadBoyDuration As Integer
+    <DataMember()>
+    Public streakColdBadBoySince As DateTime
+    <DataMember()>
+    Public streakColdGoalDuration As Integer
+    <DataMember()>
+    Public streakColdGoalSince As DateTime
+    <DataMember()>
+    Public streakColdPointsDuration As Integer
+    <DataMember()>
+    Public streakColdPointsSince As DateTime
+    <DataMember()>
+    Public streakHotBadBoyDuration As Integer
+    <DataMember()>
+    Public streakHotBadBoyPIM As Integer
+    <DataMember()>
+    Public streakHotBadBoySince As DateTime
+    <DataMember()>
+    Public streakHotGoalDuration As Integer
+    <DataMember()>
+    Public streakHotGoalGoals As Integer
+    <DataMember()>
+    Public streakHotGoalSince As DateTime
+    <DataMember()>
+    Public streakHotPointsDuration As Integer
+    <DataMember()>
+    Public streakHotPointsPoints As Integer
+    <DataMember()>
+    Public streakHotPointsSince As DateTime
+    <DataMember()>
+    Public takeAways As Integer
+    <DataMember()>
+    Public takeawaysDefensiveZone As Integer
+    <DataMember()>
+    Public takeawaysNeutralZone As Integer
+    <DataMember()>
+    Public takeawaysOffensiveZone As Integer
+    <DataMember()>
+    Public votingFirstStar As Integer
+    <DataMember()>
+    Public votingSecondStar As Integer
+    <DataMember()>
+    Public votingThirdStar As Integer
+    <DataMember()>
+    Public weight As Integer
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsTransferData
+    <DataMember()>
+    Public id As Integer
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsSingleTeam
+    <DataMember()>
+    Public teamid As Integer
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsSingleGame
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsSingleGameQuick
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsPlayerHiScore
+End Class
+
+<System.Serializable(), DataContract()>
+Public Class clsSingleTeamFeverValues
+End Class
+
+
 #End Region

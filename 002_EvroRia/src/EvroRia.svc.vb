@@ -30,6 +30,7 @@ Public Class EvroRia
     Private _allPersons As Object = New List(Of clsTransferData)()
     Private Shared monitorobj As New Object()
     Private SFS_LOCAL_MEMSTREAM As MemoryStream
+    Private Const CGR_LOCAL_FILE As String = "c:\inetpub\LocalUser\gamereporter\gamereport-ega.xml"
 
 
     Public Function getGamesOfLeague(customerID As Integer, userPWD As String, leagueID As Integer) As clsAllGames Implements iEvroRia.getGamesOfLeague
@@ -158,20 +159,52 @@ Public Class EvroRia
     End Function
 
     ''' <summary>
-    ''' Returns True for every report, and the report is not kept.
+    ''' Keeps the report as the current game report in the report file; the next getCGR computes
+    ''' it afresh. False when the file cannot be written.
     ''' </summary>
     Public Function uploadCGR(cgr As CompleteGameReport) As Boolean Implements iEvroRia.uploadCGR
-
+        SyncLock monitorobj
+            Try
+                Using fs As New FileStream(CGR_LOCAL_FILE, FileMode.Create)
+                    Dim dcs As New DataContractSerializer(GetType(CompleteGameReport))
+                    dcs.WriteObject(fs, cgr)
+                End Using
+            Catch ex As Exception
+                Return False
+            End Try
+            lastKnownGoodGR = Nothing
+        End SyncLock
         Return True
 
     End Function
 
+    ''' <summary>
+    ''' Nothing until a report has been uploaded. Power play and penalty kill are computed once and
+    ''' kept until the report file changes.
+    ''' </summary>
     Public Function getCGR() As CompleteGameReport Implements iEvroRia.getCGR
-        Return Nothing
+        SyncLock monitorobj
+            If lastKnownGoodGR Is Nothing AndAlso File.Exists(CGR_LOCAL_FILE) Then
+                lastKnownGoodGR = talveno.clsFormula.calcPPPK(readCGR(), 2, 5)
+            End If
+            Return lastKnownGoodGR
+        End SyncLock
     End Function
 
     Public Function getCGRAtGameTimeSek(currentGameTimeSek As Integer) As CompleteGameReport Implements iEvroRia.getCGRAtGameTimeSek
-        Return Nothing
+        ' clsFormula keeps its state in Shared fields, so calcPPPK runs under the same lock as
+        ' in getCGR.
+        SyncLock monitorobj
+            Dim cgr As CompleteGameReport = readCGR()
+            cgr.gamedata.currentGameTime = talveno.clsFormula.sec2mmss(currentGameTimeSek)
+            Return talveno.clsFormula.calcPPPK(cgr, 2, 5)
+        End SyncLock
+    End Function
+
+    Private Function readCGR() As CompleteGameReport
+        Using fs As New FileStream(CGR_LOCAL_FILE, FileMode.Open, FileAccess.Read)
+            Return CType(New DataContractSerializer(GetType(CompleteGameReport)).ReadObject(fs), CompleteGameReport)
+        End Using
     End Function
 
 #End Region
@@ -188,7 +221,7 @@ Public Class EvroRia
 #Region "construction"
 
     Public Sub New()
-        Dim path As String = "c:\inetpub\LocalUser\gamereporter\gamereport-ega.xml"
+        Dim path As String = CGR_LOCAL_FILE
         Dim fi As New FileInfo(path)
         ' The path is used only for its directory. FileSystemWatcher throws ArgumentException if
         ' that directory does not exist, so the service cannot be constructed without it. Only

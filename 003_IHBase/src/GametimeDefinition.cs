@@ -20,9 +20,18 @@ namespace IHBase
 
         #region "Funktionen"
 
+        /// <summary>
+        /// The same Gametime as FromMMSS(string) for that clock; a given period replaces the
+        /// computed one.
+        /// </summary>
         public Gametime FromMMSS(int mm, int ss, int? period = null)
         {
-            return null;
+            Gametime gT = FromMMSS(String.Format("{0:00}{1:00}", mm, ss));
+            if (period != null)
+            {
+                gT.Period = period;
+            }
+            return gT;
         }
 
         /// <summary>
@@ -76,7 +85,7 @@ namespace IHBase
 
         public int GetPeriodFromMMSS(string mmss)
         {
-            int periodOut = 1;
+            int periodOut = CalculationHelper.GetPeriodFromMMSS(mmss, this);
             
 
 
@@ -85,11 +94,11 @@ namespace IHBase
 
         public int GetAbsoluteSecondsFromMMSS(string mmss)
         {
-            int periodOut = 1;
+            int secondsOut = FromMMSS(mmss).Seconds.Value;
 
 
 
-            return periodOut;
+            return secondsOut;
         }
         #endregion
     }

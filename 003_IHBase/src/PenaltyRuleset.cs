@@ -1,0 +1,7 @@
+namespace IHDbLibrary
+{
+    [System.Serializable]
+    public class PenaltyRuleset
+    {
+    }
+}

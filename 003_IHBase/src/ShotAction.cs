@@ -1,0 +1,10 @@
+namespace IHBase
+{
+    [System.Serializable]
+    public class ShotAction : GameAction
+    {
+        #region Properties
+        public ShotType ShotType { get; set; }
+        #endregion
+    }
+}

@@ -1,0 +1,11 @@
+namespace IHBase
+{
+    public enum ShotType
+    {
+        GKSAVE,
+        MISS,
+        BLOCK,
+        FANNED,
+        GOAL
+    }
+}

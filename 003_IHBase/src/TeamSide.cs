@@ -1,0 +1,8 @@
+namespace IHBase
+{
+    public enum TeamSide
+    {
+        HOME,
+        AWAY
+    }
+}

@@ -31,6 +31,7 @@ Public Class EvroRia
     Private Shared monitorobj As New Object()
     Private SFS_LOCAL_MEMSTREAM As MemoryStream
     Private Const CGR_LOCAL_FILE As String = "c:\inetpub\LocalUser\gamereporter\gamereport-ega.xml"
+    Private Const SETTINGS_FILE As String = "C:\Inetpub\LocalUser\gamereporter\gamereport-settings.txt"
 
 
     Public Function getGamesOfLeague(customerID As Integer, userPWD As String, leagueID As Integer) As clsAllGames Implements iEvroRia.getGamesOfLeague
@@ -102,8 +103,8 @@ Public Class EvroRia
     End Function
 
     Public Function getOnlineScoringData(customerID As Integer, userPWD As String, gameID As Integer) As clsSingleGame Implements iEvroRia.getOnlineScoringData
-        ' Returns Nothing for every input, so clients receive a null result.
-        Return Nothing
+        ' Nothing for an unknown game id.
+        Return New clsAllGames(gameID).allGames.FirstOrDefault()
     End Function
 
     Public Function getSinglePlayerDataTopscorer(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, pid As Integer) As clsPlayerHiScore Implements iEvroRia.getSinglePlayerDataTopscorer
@@ -113,17 +114,20 @@ Public Class EvroRia
 
     Public Function getEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterPhase As String) As List(Of clsEncounterData) Implements iEvroRia.getEncounterData
         Dim EncounterData As List(Of clsEncounterData)
-        Return Nothing
+        EncounterData = getEncounters("encounterphase = @p1", leagueID, encounterPhase)
+        Return EncounterData
     End Function
 
     Public Function getSingleEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As clsEncounterData Implements iEvroRia.getSingleEncounterData
         Dim EncounterData As clsEncounterData
-        Return Nothing
+        EncounterData = getEncounters("id = @p1", leagueID, encounterID).FirstOrDefault()
+        Return EncounterData
     End Function
 
     Public Function getGamesFromEncounter(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As List(Of clsSingleGameQuick) Implements iEvroRia.getGamesFromEncounter
         Dim EncounterData As List(Of clsSingleGameQuick)
-        Return Nothing
+        EncounterData = getGamesQuick("leagueid = @p0 AND encounterid = @p1", leagueID, encounterID)
+        Return EncounterData
     End Function
 
     Public Function configureWebservice(lesen As Boolean, daten As String, code As String) As String Implements iEvroRia.configureWebservice
@@ -135,7 +139,7 @@ Public Class EvroRia
         If lesen = False Then
             Try
                 ' False as the last argument replaces the whole file instead of appending to it.
-                My.Computer.FileSystem.WriteAllText("C:\Inetpub\LocalUser\gamereporter\gamereport-settings.txt", daten, False)
+                My.Computer.FileSystem.WriteAllText(SETTINGS_FILE, daten, False)
                 result = "OK"
             Catch ex As System.Exception
                 ' Write and read failures come back as the text ERROR, not as service faults.
@@ -145,7 +149,7 @@ Public Class EvroRia
         ElseIf lesen = True Then
             Try
                 ' The whole file text is returned unchanged.
-                result = My.Computer.FileSystem.ReadAllText("C:\Inetpub\LocalUser\gamereporter\gamereport-settings.txt")
+                result = My.Computer.FileSystem.ReadAllText(SETTINGS_FILE)
             Catch ex As Exception
                 result = "ERROR"
             End Try
@@ -288,13 +292,15 @@ Public Class EvroRia
 
     Private Function INTERNALlastCompletedGameDay(_customerID As Integer, _userPWD As String, divisionID As Integer) As Integer
 
-        Return 0
+        ' The highest gameday of the division whose games all have a result, 0 when there is none.
+        Return getLeagueRows("SELECT coalesce(max(gameday), 0) FROM (SELECT gameday FROM game WHERE divisionid = @p0 GROUP BY gameday " &
+                             "HAVING bool_and(goalshome IS NOT NULL AND goalsaway IS NOT NULL)) AS completed", divisionID)(0)(0)
 
     End Function
 
     Private Function INTERNALgetGamesOfLeagueGameDayOnly(customerID As Integer, userPWD As String, leagueID As Integer, gameDay As Integer) As List(Of clsSingleGameQuick)
 
-        Return Nothing
+        Return getGamesQuick("leagueid = @p0 AND gameday = @p1", leagueID, gameDay)
 
     End Function
 
@@ -308,6 +314,65 @@ Public Class EvroRia
 
 #Region "localmethods"
 
+    ''' <summary>
+    ''' Opens the league database. Its connection string is the whole text of the settings file that
+    ''' configureWebservice writes, e.g. Host=localhost;Database=league;Username=league;Password=league.
+    ''' </summary>
+    Friend Shared Function getLeagueConnection() As NpgsqlConnection
+        Dim con As New NpgsqlConnection(My.Computer.FileSystem.ReadAllText(SETTINGS_FILE))
+        con.Open()
+        Return con
+    End Function
+
+    ''' <summary>
+    ''' Runs a league query whose values go in as the parameters @p0, @p1, ... in the order given.
+    ''' Each row comes back as its column values, with NULL as Nothing.
+    ''' </summary>
+    Friend Shared Function getLeagueRows(sql As String, ParamArray values() As Object) As List(Of Object())
+        Dim rows As New List(Of Object())
+        Using con As NpgsqlConnection = getLeagueConnection(), cmd As New NpgsqlCommand(sql, con)
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("p" & i, values(i))
+            Next
+            Using reader As NpgsqlDataReader = cmd.ExecuteReader()
+                While reader.Read()
+                    Dim row(reader.FieldCount - 1) As Object
+                    reader.GetValues(row)
+                    rows.Add(row.Select(Function(v) If(IsDBNull(v), Nothing, v)).ToArray())
+                End While
+            End Using
+        End Using
+        Return rows
+    End Function
+
+    ''' <summary>
+    ''' The lookup list that a query of id and name gives.
+    ''' </summary>
+    Friend Shared Function getTransferData(sql As String) As List(Of clsTransferData)
+        Return getLeagueRows(sql).Select(Function(r) New clsTransferData With {.id = r(0), .name = r(1)}).ToList()
+    End Function
+
+    ''' <summary>
+    ''' The games that the condition picks, by gameday, date and id.
+    ''' </summary>
+    Private Function getGamesQuick(condition As String, ParamArray values() As Object) As List(Of clsSingleGameQuick)
+        Return getLeagueRows("SELECT id, gameday, gamedate, hometeamid, awayteamid, goalshome, goalsaway, overtime FROM game WHERE " &
+                             condition & " ORDER BY gameday, gamedate, id", values).Select(
+            Function(r) New clsSingleGameQuick With {.gameid = r(0), .gameday = r(1), .gamedate = r(2), .homeTeamID = r(3),
+                                                     .awayTeamID = r(4), .goalsHome = r(5), .goalsAway = r(6), .overtime = r(7)}).ToList()
+    End Function
+
+    ''' <summary>
+    ''' The encounters of the league (@p0) that the condition picks, by id.
+    ''' </summary>
+    Private Function getEncounters(condition As String, ParamArray values() As Object) As List(Of clsEncounterData)
+        Return getLeagueRows("SELECT id, encounterphase, divisionid, longname, shortname, posx, posy, bestof, isdecided, teamaid, teambid, " &
+                             "power, gameswonteama, gameswonteamb FROM encounter WHERE leagueid = @p0 AND " & condition & " ORDER BY id", values).Select(
+            Function(r) New clsEncounterData With {.encounterID = r(0), .encounterPhase = r(1), .divisionID = r(2), .longName = r(3),
+                                                   .shortName = r(4), .posX = r(5), .posY = r(6), .bestOf = r(7), .isDecided = r(8),
+                                                   .teamAid = r(9), .teamBid = r(10), .power = r(11), .gamesWonTeamA = r(12),
+                                                   .gamesWonTeamB = r(13)}).ToList()
+    End Function
 
 #End Region
 
@@ -339,8 +404,37 @@ Public Class clsAllGames
     Public allGames As List(Of clsSingleGame)
 
     Private Function fill(datum As String) As Boolean
+        ' An empty datum takes every game of the league, else those played on that day (dd.MM.yyyy).
+        Return fillWhere("leagueid = @p0 AND (@p1 = '' OR to_char(gamedate, 'DD.MM.YYYY') = @p1)", _leagueID, datum)
+    End Function
+
+    ''' <summary>
+    ''' Loads the four lookup lists, then the games that the condition picks, named through them.
+    ''' </summary>
+    Private Function fillWhere(condition As String, ParamArray values() As Object) As Boolean
+        _allTeams = EvroRia.getTransferData("SELECT id, name FROM team")
+        _allDivisions = EvroRia.getTransferData("SELECT id, name FROM division")
+        _allLocations = EvroRia.getTransferData("SELECT id, name FROM location")
+        _allEncounters = EvroRia.getTransferData("SELECT id, longname FROM encounter")
+        For Each r In EvroRia.getLeagueRows("SELECT id, leagueid, divisionid, gameday, gamedate, hometeamid, awayteamid, locationid, encounterid, " &
+                                            "goalshome, goalsaway, overtime FROM game WHERE " & condition & " ORDER BY gameday, gamedate, id", values)
+            allGames.Add(New clsSingleGame With {.gameid = r(0), .leagueID = r(1), .divisionID = r(2), .divisionName = getDivisionData(r(2)).name,
+                                                 .gameday = r(3), .gamedate = r(4), .homeTeamID = r(5), .homeTeamName = getTeamData(r(5)).name,
+                                                 .awayTeamID = r(6), .awayTeamName = getTeamData(r(6)).name, .locationID = r(7),
+                                                 .locationName = getLocationData(r(7)).name, .encounterID = r(8),
+                                                 .encounterName = getEncounterData(r(8)).name, .goalsHome = r(9), .goalsAway = r(10),
+                                                 .overtime = r(11)})
+        Next
         Return True
     End Function
+
+    ''' <summary>
+    ''' Holds only the game with the given id, for the online scoring data.
+    ''' </summary>
+    Friend Sub New(gameID As Integer)
+        allGames = New List(Of clsSingleGame)()
+        fillWhere("id = @p0", gameID)
+    End Sub
 
     ''' <summary>
     ''' This is the form without a date. The four-argument constructor passes datum through to fill

@@ -1186,6 +1186,8 @@ End Class
 Public Class clsTransferData
     <DataMember()>
     Public id As Integer
+    <DataMember()>
+    Public name As String
 End Class
 
 <System.Serializable(), DataContract()>
@@ -1196,10 +1198,61 @@ End Class
 
 <System.Serializable(), DataContract()>
 Public Class clsSingleGame
+    <DataMember()>
+    Public gameid As Integer
+    <DataMember()>
+    Public leagueID As Integer
+    <DataMember()>
+    Public divisionID As Integer
+    <DataMember()>
+    Public divisionName As String
+    <DataMember()>
+    Public gameday As Integer
+    <DataMember()>
+    Public gamedate As Date
+    <DataMember()>
+    Public homeTeamID As Integer
+    <DataMember()>
+    Public homeTeamName As String
+    <DataMember()>
+    Public awayTeamID As Integer
+    <DataMember()>
+    Public awayTeamName As String
+    <DataMember()>
+    Public locationID As Integer
+    <DataMember()>
+    Public locationName As String
+    <DataMember()>
+    Public encounterID As Integer
+    <DataMember()>
+    Public encounterName As String
+    ''' <summary>Nothing until the game is played.</summary>
+    <DataMember()>
+    Public goalsHome As Integer?
+    <DataMember()>
+    Public goalsAway As Integer?
+    <DataMember()>
+    Public overtime As Boolean
 End Class
 
 <System.Serializable(), DataContract()>
 Public Class clsSingleGameQuick
+    <DataMember()>
+    Public gameid As Integer
+    <DataMember()>
+    Public gameday As Integer
+    <DataMember()>
+    Public gamedate As Date
+    <DataMember()>
+    Public homeTeamID As Integer
+    <DataMember()>
+    Public awayTeamID As Integer
+    <DataMember()>
+    Public goalsHome As Integer?
+    <DataMember()>
+    Public goalsAway As Integer?
+    <DataMember()>
+    Public overtime As Boolean
 End Class
 
 <System.Serializable(), DataContract()>

@@ -18,14 +18,20 @@ Public Class ServiceTests
 
     Public Sub New()
         File.Delete(REPORT_FILE)
+        host = OpenHost(address)
+    End Sub
+
+    ''' <summary>Hosts the service on a free loopback port, whose address it gives back.</summary>
+    Friend Shared Function OpenHost(ByRef address As String) As ServiceHost
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
         address = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port & "/EvroRia"
         probe.Stop()
-        host = New ServiceHost(GetType(Global.EvroRia.EvroRia), New Uri(address))
+        Dim host As New ServiceHost(GetType(Global.EvroRia.EvroRia), New Uri(address))
         host.AddServiceEndpoint(GetType(Global.EvroRia.iEvroRia), New BasicHttpBinding(), "")
         host.Open()
-    End Sub
+        Return host
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         host.Close()
@@ -34,6 +40,10 @@ Public Class ServiceTests
     End Sub
 
     Private Function Client(Of T)() As T
+        Return Client(Of T)(address)
+    End Function
+
+    Friend Shared Function Client(Of T)(address As String) As T
         Return New ChannelFactory(Of T)(New BasicHttpBinding(), New EndpointAddress(address)).CreateChannel()
     End Function
 

@@ -21,7 +21,11 @@ Public Class ServiceTests
         host = OpenHost(address)
     End Sub
 
-    ''' <summary>Hosts the service on a free loopback port, whose address it gives back.</summary>
+    ''' <summary>
+    ''' Hosts the service on a free loopback port, whose address it gives back. Mono's ServiceHost
+    ''' leaves a transaction scope on the thread that opens it, where the league queries' database
+    ''' connections would later find it as the ambient transaction, so a thread of its own opens it.
+    ''' </summary>
     Friend Shared Function OpenHost(ByRef address As String) As ServiceHost
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
@@ -29,7 +33,7 @@ Public Class ServiceTests
         probe.Stop()
         Dim host As New ServiceHost(GetType(Global.EvroRia.EvroRia), New Uri(address))
         host.AddServiceEndpoint(GetType(Global.EvroRia.iEvroRia), New BasicHttpBinding(), "")
-        host.Open()
+        Threading.Tasks.Task.Factory.StartNew(AddressOf host.Open, Threading.Tasks.TaskCreationOptions.LongRunning).Wait()
         Return host
     End Function
 

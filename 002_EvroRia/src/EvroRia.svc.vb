@@ -269,17 +269,25 @@ Public Class EvroRia
 
     Private Function getTableOfLeague(_customerID As Integer, _userPWD As String, divid As Integer, gameday As Integer, AllHomeAway As Integer, compareDay As Integer) As List(Of clsSingleTeam)
 
-        Return Nothing
+        ' gameday 0 and compareDay 0 stand for the whole competition; compareDay -1 compares nothing.
+        Dim table As List(Of clsSingleTeam) = computeLeagueTable(divid, 1, If(gameday = 0, Integer.MaxValue, gameday), AllHomeAway)
+        If compareDay >= 0 Then
+            Dim compared As List(Of clsSingleTeam) = computeLeagueTable(divid, 1, If(compareDay = 0, Integer.MaxValue, compareDay), AllHomeAway)
+            For Each stm As clsSingleTeam In table
+                stm.comparePosition = getClsSingleTeam(compared, stm.teamid).position
+            Next
+        End If
+        Return table
 
     End Function
 
     Private Function getTableOfLeagueFromToGameday(_customerID As Integer, _userPWD As String, divid As Integer, gamedayFrom As Integer, gamedayTo As Integer, AllHomeAway As Integer) As List(Of clsSingleTeam)
 
-        Return Nothing
+        Return computeLeagueTable(divid, gamedayFrom, gamedayTo, AllHomeAway)
 
     End Function
 
-    Private Function getClsSingleTeam(liste As List(Of clsSingleTeam), teamid As Integer) As clsSingleTeam
+    Private Shared Function getClsSingleTeam(liste As List(Of clsSingleTeam), teamid As Integer) As clsSingleTeam
         For Each stm As clsSingleTeam In liste
             If stm.teamid = teamid Then
                 Return stm
@@ -306,7 +314,17 @@ Public Class EvroRia
 
     Private Function INTERNALgetFeverValues(customerID As Integer, userPWD As String, divID As Integer, AllHomeAway As Integer) As List(Of clsSingleTeamFeverValues)
 
-        Return Nothing
+        ' Each team of the division, in the order of the table, with its position after every gameday
+        ' up to the last completed one.
+        Dim fever As List(Of clsSingleTeamFeverValues) = computeLeagueTable(divID, 1, Integer.MaxValue, AllHomeAway).Select(
+            Function(stm) New clsSingleTeamFeverValues With {.teamid = stm.teamid, .teamName = stm.teamName, .positions = New List(Of Integer)}).ToList()
+        For day As Integer = 1 To INTERNALlastCompletedGameDay(customerID, userPWD, divID)
+            Dim table As List(Of clsSingleTeam) = computeLeagueTable(divID, 1, day, AllHomeAway)
+            For Each team As clsSingleTeamFeverValues In fever
+                team.positions.Add(getClsSingleTeam(table, team.teamid).position)
+            Next
+        Next
+        Return fever
 
     End Function
 
@@ -351,6 +369,56 @@ Public Class EvroRia
     Friend Shared Function getTransferData(sql As String) As List(Of clsTransferData)
         Return getLeagueRows(sql).Select(Function(r) New clsTransferData With {.id = r(0), .name = r(1)}).ToList()
     End Function
+
+    ''' <summary>
+    ''' The table of the division over its played games of gamedays gamedayFrom to gamedayTo.
+    ''' AllHomeAway 0 counts all of them, 1 only the first half of the season (Hinrunde: gamedays up to
+    ''' half the division's highest gameday, rounded up), 2 only the second half (Rückrunde). Every
+    ''' team of the division stands in it, ordered by points, goal difference, goals for and teamid.
+    ''' </summary>
+    Friend Shared Function computeLeagueTable(divid As Integer, gamedayFrom As Integer, gamedayTo As Integer, AllHomeAway As Integer) As List(Of clsSingleTeam)
+        Dim table As List(Of clsSingleTeam) = getLeagueRows("SELECT id, name FROM team WHERE divisionid = @p0", divid).Select(
+            Function(r) New clsSingleTeam With {.teamid = r(0), .teamName = r(1)}).ToList()
+        For Each g In getLeagueRows("WITH half AS (SELECT (max(gameday) + 1) / 2 AS gameday FROM game WHERE divisionid = @p0) " &
+                                    "SELECT hometeamid, awayteamid, goalshome, goalsaway, overtime FROM game, half " &
+                                    "WHERE divisionid = @p0 AND goalshome IS NOT NULL AND goalsaway IS NOT NULL AND game.gameday BETWEEN @p1 AND @p2 " &
+                                    "AND CASE @p3 WHEN 1 THEN game.gameday <= half.gameday WHEN 2 THEN game.gameday > half.gameday ELSE true END",
+                                    divid, gamedayFrom, gamedayTo, AllHomeAway)
+            countGame(getClsSingleTeam(table, g(0)), g(2), g(3), g(4))
+            countGame(getClsSingleTeam(table, g(1)), g(3), g(2), g(4))
+        Next
+        table = table.OrderByDescending(Function(stm) stm.points).ThenByDescending(Function(stm) stm.goalsFor - stm.goalsAgainst).
+            ThenByDescending(Function(stm) stm.goalsFor).ThenBy(Function(stm) stm.teamid).ToList()
+        For i As Integer = 0 To table.Count - 1
+            table(i).position = i + 1
+        Next
+        Return table
+    End Function
+
+    ''' <summary>
+    ''' A win gives 3 points, 2 after overtime, an overtime loss 1 and equal goals 1 to each team.
+    ''' </summary>
+    Private Shared Sub countGame(team As clsSingleTeam, goalsFor As Integer, goalsAgainst As Integer, overtime As Boolean)
+        ' A team from outside the division has no line in its table.
+        If team Is Nothing Then Return
+        team.games += 1
+        team.goalsFor += goalsFor
+        team.goalsAgainst += goalsAgainst
+        If goalsFor > goalsAgainst AndAlso overtime Then
+            team.overtimeWins += 1
+            team.points += 2
+        ElseIf goalsFor > goalsAgainst Then
+            team.wins += 1
+            team.points += 3
+        ElseIf goalsFor < goalsAgainst AndAlso overtime Then
+            team.overtimeLosses += 1
+            team.points += 1
+        ElseIf goalsFor < goalsAgainst Then
+            team.losses += 1
+        Else
+            team.points += 1
+        End If
+    End Sub
 
     ''' <summary>
     ''' The games that the condition picks, by gameday, date and id.

@@ -24,6 +24,12 @@ Public Class clsAllTeams
 
     Private Function getAllTeamsOfLeague(ByVal selectionMode As Integer) As Boolean
 
+        'Every mode gives the teams of the league by name
+        Me._allClubs = EvroRia.getTransferData("SELECT id, name FROM club")
+        Me._allNations = EvroRia.getTransferData("SELECT id, name FROM nation")
+        For Each r In EvroRia.getLeagueRows("SELECT id, name, clubid, nationid FROM team WHERE leagueid = @p0 ORDER BY name", Me._leagueID)
+            Me.allTeams.Add(New clsSingleTeam With {.teamid = r(0), .teamName = r(1), .clubName = getClubData(r(2)).name, .nationName = getNationData(r(3)).name})
+        Next
         Return True
 
     End Function
@@ -31,6 +37,8 @@ Public Class clsAllTeams
 
     Private Function getTableOfLeague() As Boolean
 
+        'The whole competition, all games, no comparison
+        Me.allTeams = EvroRia.computeLeagueTable(Me._divisionID, 1, Integer.MaxValue, 0)
         Return True
 
     End Function

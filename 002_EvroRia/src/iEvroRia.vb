@@ -1194,6 +1194,33 @@ End Class
 Public Class clsSingleTeam
     <DataMember()>
     Public teamid As Integer
+    <DataMember()>
+    Public teamName As String
+    <DataMember()>
+    Public clubName As String
+    <DataMember()>
+    Public nationName As String
+    <DataMember()>
+    Public position As Integer
+    <DataMember()>
+    Public games As Integer
+    <DataMember()>
+    Public wins As Integer
+    <DataMember()>
+    Public overtimeWins As Integer
+    <DataMember()>
+    Public overtimeLosses As Integer
+    <DataMember()>
+    Public losses As Integer
+    <DataMember()>
+    Public goalsFor As Integer
+    <DataMember()>
+    Public goalsAgainst As Integer
+    <DataMember()>
+    Public points As Integer
+    ''' <summary>The position in the table of the compared gameday, 0 without a comparison.</summary>
+    <DataMember()>
+    Public comparePosition As Integer
 End Class
 
 <System.Serializable(), DataContract()>
@@ -1261,6 +1288,13 @@ End Class
 
 <System.Serializable(), DataContract()>
 Public Class clsSingleTeamFeverValues
+    <DataMember()>
+    Public teamid As Integer
+    <DataMember()>
+    Public teamName As String
+    ''' <summary>The team's table position after gameday 1, 2, ...</summary>
+    <DataMember()>
+    Public positions As List(Of Integer)
 End Class
 
 

@@ -109,7 +109,9 @@ Public Class EvroRia
 
     Public Function getSinglePlayerDataTopscorer(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, pid As Integer) As clsPlayerHiScore Implements iEvroRia.getSinglePlayerDataTopscorer
         Dim PlayerScorerData As clsPlayerHiScore
-        Return Nothing
+        ' The person's first line in the list of every row, zero games included.
+        PlayerScorerData = makeHiScoreList(customerID, userPWD, leagueID, Integer.MaxValue, seasonLimit, 1, 0).Find(Function(line) line.playerid = pid)
+        Return PlayerScorerData
     End Function
 
     Public Function getEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterPhase As String) As List(Of clsEncounterData) Implements iEvroRia.getEncounterData
@@ -243,7 +245,8 @@ Public Class EvroRia
 #Region "own_methods"
 
     Public Function makeHiScoreList(_customerID As Integer, _userPWD As String, _leagueID As Integer, _positionLimit As Integer, _seasonLimit As Integer, showPlayersWithZeroGames As Integer, sortParam As Integer) As List(Of clsPlayerHiScore)
-        Return Nothing
+        ' leagueID -1 takes every league.
+        Return getHiScoreList("(@p0 = -1 OR pl.leagueid = @p0) AND pl.seasonid = @p1", _positionLimit, showPlayersWithZeroGames, sortParam, _leagueID, _seasonLimit)
     End Function
 
     Private Function getPersonData(id As Integer) As clsTransferData
@@ -259,12 +262,13 @@ Public Class EvroRia
 
     Public Function makeSYTAVIOHiScoreList(_customerID As Integer, _userPWD As String, _seasonID As Integer, _positionLimit As Integer, showPlayersWithZeroGames As Integer, sortParam As Integer) As List(Of clsPlayerHiScore)
 
-        Return Nothing
+        Return getHiScoreList("pl.seasonid = @p0", _positionLimit, showPlayersWithZeroGames, sortParam, _seasonID)
 
     End Function
 
     Public Function INTERNALgetSinglePlayerDataSYTAVIO(_customerID As Integer, _userPWD As String, _seasonID As Integer, pid As Integer) As clsPlayerHiScore
-        Return Nothing
+        ' The person's first line in the list of every row, zero games included.
+        Return makeSYTAVIOHiScoreList(_customerID, _userPWD, _seasonID, Integer.MaxValue, 1, 0).Find(Function(line) line.playerid = pid)
     End Function
 
     Private Function getTableOfLeague(_customerID As Integer, _userPWD As String, divid As Integer, gameday As Integer, AllHomeAway As Integer, compareDay As Integer) As List(Of clsSingleTeam)
@@ -419,6 +423,35 @@ Public Class EvroRia
             team.points += 1
         End If
     End Sub
+
+    ''' <summary>
+    ''' One line for each player row that the condition picks, its points being goals and assists.
+    ''' showPlayersWithZeroGames 0 leaves out rows without games. sortParam 1 sorts by goals, 2 by
+    ''' assists, 3 by penalty minutes and any other by points, each descending, then by points and last
+    ''' name. At most positionLimit lines.
+    ''' </summary>
+    Private Function getHiScoreList(condition As String, positionLimit As Integer, showPlayersWithZeroGames As Integer, sortParam As Integer, ParamArray values() As Object) As List(Of clsPlayerHiScore)
+        Dim lines As IEnumerable(Of clsPlayerHiScore) = getLeagueRows(
+            "SELECT p.id, p.firstname, p.lastname, t.name, pl.jerseynr, pl.games, pl.goals, pl.assists, pl.pim FROM player pl " &
+            "JOIN person p ON p.id = pl.personid JOIN team t ON t.id = pl.teamid WHERE " & condition, values).Select(
+            Function(r) New clsPlayerHiScore With {.playerid = r(0), .firstName = r(1), .lastName = r(2), .teamName = r(3), .jerseyNr = r(4),
+                                                   .games = r(5), .goals = r(6), .assists = r(7), .points = r(6) + r(7), .pim = r(8)})
+        If showPlayersWithZeroGames = 0 Then
+            lines = lines.Where(Function(line) line.games > 0)
+        End If
+        Dim sortKey As Func(Of clsPlayerHiScore, Integer)
+        Select Case sortParam
+            Case 1
+                sortKey = Function(line) line.goals
+            Case 2
+                sortKey = Function(line) line.assists
+            Case 3
+                sortKey = Function(line) line.pim
+            Case Else
+                sortKey = Function(line) line.points
+        End Select
+        Return lines.OrderByDescending(sortKey).ThenByDescending(Function(line) line.points).ThenBy(Function(line) line.lastName).Take(positionLimit).ToList()
+    End Function
 
     ''' <summary>
     ''' The games that the condition picks, by gameday, date and id.

@@ -37,6 +37,14 @@ Public Class clsAllPlayers
     '*********
     Public Function fillAllPlayersFromTeamAndSpecificLeague(ByVal tid As Integer, ByVal lid As Integer) As Boolean
 
+        'The club of the team, every team of that club in the league, their players of that league
+        Me._allNations = EvroRia.getTransferData("SELECT id, name FROM nation")
+        For Each r In EvroRia.getLeagueRows("SELECT p.id, p.firstname, p.lastname, pl.jerseynr, p.nationid FROM player pl JOIN person p ON p.id = pl.personid " &
+                                            "WHERE pl.leagueid = @p1 AND pl.teamid IN (SELECT id FROM team WHERE leagueid = @p1 AND " &
+                                            "clubid = (SELECT clubid FROM team WHERE id = @p0)) ORDER BY p.lastname", tid, lid)
+            Me.allPlayers.Add(New clsSinglePlayer With {.playerid = r(0), .firstName = r(1), .lastName = r(2), .playerJerseyNr = r(3),
+                                                        .playerNationOlympic1 = getNationData(r(4)).name})
+        Next
         Return True
     End Function
 

@@ -1284,6 +1284,26 @@ End Class
 
 <System.Serializable(), DataContract()>
 Public Class clsPlayerHiScore
+    <DataMember()>
+    Public playerid As Integer
+    <DataMember()>
+    Public firstName As String
+    <DataMember()>
+    Public lastName As String
+    <DataMember()>
+    Public teamName As String
+    <DataMember()>
+    Public jerseyNr As Integer
+    <DataMember()>
+    Public games As Integer
+    <DataMember()>
+    Public goals As Integer
+    <DataMember()>
+    Public assists As Integer
+    <DataMember()>
+    Public points As Integer
+    <DataMember()>
+    Public pim As Integer
 End Class
 
 <System.Serializable(), DataContract()>

@@ -16,7 +16,9 @@ End Class
 ''' with configureWebservice and hosts the service on a loopback port.
 ''' League 1: division 1 plays gamedays 1-4 (team 4 plays none, game 5 is unplayed), division 6
 ''' holds the playoff games of encounter 1. League 2 holds a team of club 1. League 3 (division 3)
-''' orders its table by the tie-breaks alone.
+''' orders its table by the tie-breaks alone. Players of season 2026: Berger (EC Alpha) 8+2,
+''' Auer (EC Alpha II) 1+7, Zach (HC Beta) 5+6, Huber (EC Alpha) without games, Moser (league 2) 9+3,
+''' and Berger again with EC Alpha in a cup (league 7) 0+1.
 ''' </summary>
 Public Class LeagueDatabase
     Implements IDisposable
@@ -74,6 +76,19 @@ Public Class LeagueDatabase
             Insert(con, "game", 22, 3, 3, 1, New Date(2026, 10, 1), 9, 10, N, N, 2, 0, False)
             Insert(con, "game", 23, 3, 3, 1, New Date(2026, 10, 1), 12, 11, N, N, 3, 3, False)
             Insert(con, "game", 24, 3, 3, 1, New Date(2026, 10, 1), 14, 13, N, N, 1, 1, False)
+            Insert(con, "person", 1, "Anna", "Berger", 1)
+            Insert(con, "person", 2, "Chris", "Auer", 2)
+            Insert(con, "person", 3, "Dora", "Zach", 1)
+            Insert(con, "person", 4, "Emil", "Huber", 3)
+            Insert(con, "person", 5, "Franz", "Moser", 1)
+            ' player: personid, teamid, leagueid, seasonid, jerseynr, games, goals, assists, pim
+            Insert(con, "player", 1, 1, 1, 2026, 9, 10, 8, 2, 4)
+            Insert(con, "player", 2, 5, 1, 2026, 4, 8, 1, 7, 20)
+            Insert(con, "player", 3, 2, 1, 2026, 17, 9, 5, 6, 0)
+            Insert(con, "player", 4, 1, 1, 2026, 30, 0, 0, 0, 0)
+            Insert(con, "player", 5, 6, 2, 2026, 11, 7, 9, 3, 2)
+            Insert(con, "player", 3, 2, 1, 2025, 17, 12, 2, 2, 30)
+            Insert(con, "player", 1, 1, 7, 2026, 9, 2, 0, 1, 0)
         End Using
         Assert.Equal("OK", New Global.EvroRia.EvroRia().configureWebservice(False, CONNECTION, "CONFIGURATION_CODE_PLACEHOLDER"))
         host = ServiceTests.OpenHost(address)

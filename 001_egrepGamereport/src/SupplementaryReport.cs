@@ -32,7 +32,7 @@ namespace e_grep.Gamereport
 
         public AffectedPerson()
         {
-            Guid = new Guid();
+            Guid = Guid.NewGuid();
         }
 
         /// <summary>

@@ -78,6 +78,8 @@ namespace e_grep.Gamereport.Tests
             Assert.Equal("BERG Anna [07.04.1999] [L-17] HEIM", home.DisplayString);
             home.IsHomeTeam = false;
             Assert.EndsWith("[L-17] AUSW", home.DisplayString);
+            // every person has an id of its own
+            Assert.NotEqual(new AffectedPerson().Guid, home.Guid);
         }
     }
 }

@@ -244,7 +244,7 @@ Public Class clsTeam
     <DataMember()>
     Public Property goalsTotal As Integer
         Get
-            Return goalsPer1 + goalsPer2 + goalsPer3 + goalsPerOVT + goalsgws
+            Return goalsPer1 + goalsPer2 + goalsPer3 + goalsPer4 + goalsPerOVT + goalsgws
         End Get
         Set(value As Integer)
             _goalstotal = value
@@ -267,7 +267,7 @@ Public Class clsTeam
     <DataMember()>
     Public Property shotsOnGoalTotal As Integer
         Get
-            Return shotsOnGoalPer1 + shotsOnGoalPer2 + shotsOnGoalPer3 + shotsOnGoalPerOVT + shotsOnGoalGWS
+            Return shotsOnGoalPer1 + shotsOnGoalPer2 + shotsOnGoalPer3 + shotsOnGoalPer4 + shotsOnGoalPerOVT + shotsOnGoalGWS
         End Get
         Set(value As Integer)
 
@@ -316,7 +316,7 @@ Public Class clsTeam
     <DataMember()>
     Public Property PIMTotal As Integer
         Get
-            Return PIMPer1 + PIMPer2 + PIMPer3 + PIMPerOVT
+            Return PIMPer1 + PIMPer2 + PIMPer3 + PIMPer4 + PIMPerOVT
         End Get
         Set(value As Integer)
             _PIMtotal = value
@@ -404,6 +404,7 @@ Public Class clsTeam
         shotsOnGoalPer3 = 0
         shotsOnGoalPer4 = 0
         shotsOnGoalPerOVT = 0
+        shotsOnGoalGWS = 0
         shotsOnGoalTotal = 0
     End Sub
 

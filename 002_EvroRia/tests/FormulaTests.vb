@@ -70,6 +70,11 @@ Public Class FormulaTests
         team.PIMPer1 = 2
         team.PIMPerOVT = 5
         Assert.Equal(7, team.PIMTotal)
+        ' the totals count period 4 as well
+        team.addGoal(4)
+        team.addSOG(4)
+        team.PIMPer4 = 10
+        Assert.Equal({5, 3, 17}, {team.goalsTotal, team.shotsOnGoalTotal, team.PIMTotal})
         team.addFaceoff(True)
         team.addFaceoff(False)
         team.addFaceoffWithZone(0, True)

@@ -45,6 +45,28 @@ Public Class CalcPPPKTests
         Assert.Equal({0, 0, 1, 1}, PowerPlay(cgr.HomeTeam))
         Assert.Equal(220, cgr.penalties(0).calcEndTime)
         Assert.Equal(0, cgr.goals(0).gameStrength)
+        ' a second run on the same report, stopped before the penalty starts, gives its nominal times
+        cgr.gamedata.currentGameTime = "01:00"
+        clsFormula.calcPPPK(cgr, 2, 5)
+        Assert.Equal({100, 220}, {cgr.penalties(0).calcStartTime, cgr.penalties(0).calcEndTime})
+    End Sub
+
+    <Fact>
+    Public Sub PowerPlayGoalLeavesAPenaltyOfTheScorersTeamToItsTeam()
+        ' home scores on the power play in the second its own minor is called, then away scores on theirs
+        Dim homeMinor = Penalty(True, 10, 150, 2)
+        Dim cgr = clsFormula.calcPPPK(Report({Penalty(False, 20, 100, 2), homeMinor}, {Goal(True, 150), Goal(False, 200)}), 2, 5)
+        Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.HomeTeam))
+        Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.AwayTeam))
+        Assert.Equal({1, 1}, {cgr.goals(0).gameStrength, cgr.goals(1).gameStrength})
+        Assert.Equal({150, 200}, {homeMinor.calcStartTime, homeMinor.calcEndTime})
+        ' the same with the teams swapped
+        Dim awayMinor = Penalty(False, 20, 150, 2)
+        cgr = clsFormula.calcPPPK(Report({Penalty(True, 10, 100, 2), awayMinor}, {Goal(False, 150), Goal(True, 200)}), 2, 5)
+        Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.HomeTeam))
+        Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.AwayTeam))
+        Assert.Equal({1, 1}, {cgr.goals(0).gameStrength, cgr.goals(1).gameStrength})
+        Assert.Equal({150, 200}, {awayMinor.calcStartTime, awayMinor.calcEndTime})
     End Sub
 
     <Fact>

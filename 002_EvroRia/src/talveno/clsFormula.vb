@@ -337,6 +337,7 @@ Public Class clsFormula
             pen.isSearchSource = False
             pen.kombiTyp = ""
             pen.calcStartTime = -1
+            pen.calcEndTime = -1
 
             ' Only penalties of exactly minorMinutes or majorMinutes × 60 seconds take part; with
             ' minorMinutes 2 that is 120 seconds. Other penalties are marked as used here, so
@@ -1360,10 +1361,10 @@ Public Class clsFormula
                             End If
                             'add neue strafen + set addstart to sec + find new penalties:
                             If anfitemp = False Then
-                                ' When no follow-up part took the place, a waiting penalty may
-                                ' start now.
+                                ' When no follow-up part took the place, a waiting away penalty
+                                ' may start now; a home one starts with the new penalties below.
                                 endPenalty = searchPenaltyAtNowNewPenalties(sec, minorMinutes, majorMinutes) ' Try for first strafe innerhalb outliste
-                                If endPenalty.gametime > -1 Then
+                                If endPenalty.gametime > -1 And endPenalty.isHomeTeam = False Then
                                     endPenalty.hasBeenAdded = True
                                     endPenalty.calcStartTime = sec
                                     anfitemp = True
@@ -1438,7 +1439,7 @@ Public Class clsFormula
                             'add neue strafen + set addstart to sec + find new penalties:
                             If anfitemp = False Then
                                 endPenalty = searchPenaltyAtNowNewPenalties(sec, minorMinutes, majorMinutes) ' Try for first strafe innerhalb outliste
-                                If endPenalty.gametime > -1 Then
+                                If endPenalty.gametime > -1 And endPenalty.isHomeTeam = True Then
                                     endPenalty.hasBeenAdded = True
                                     endPenalty.calcStartTime = sec
                                     anfitemp = True

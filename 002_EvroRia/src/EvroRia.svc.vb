@@ -23,7 +23,7 @@ Public Class EvroRia
 
     Private Shared lastKnownGoodGR As CompleteGameReport
     Private Shared SFS_LOCAL_LASTCHANGE As String
-    Private watcherEGA As System.IO.FileSystemWatcher
+    Private Shared watcherEGA As System.IO.FileSystemWatcher
     ''' <summary>
     ''' This is declared As Object, so the For Each in getPersonData binds late to the list.
     ''' </summary>
@@ -227,6 +227,9 @@ Public Class EvroRia
 #Region "construction"
 
     Public Sub New()
+        ' One watcher serves every instance, as the cache it clears is shared; the host makes an
+        ' instance for each call.
+        If watcherEGA IsNot Nothing Then Return
         Dim path As String = CGR_LOCAL_FILE
         Dim fi As New FileInfo(path)
         ' The path is used only for its directory. FileSystemWatcher throws ArgumentException if

@@ -52,6 +52,21 @@ Public Class ServiceTests
     End Function
 
     <Fact>
+    Public Sub ServiceInstancesOfEarlierCallsAreReleased()
+        Dim first As New Global.EvroRia.EvroRia()
+        Dim later As WeakReference = NewService()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Assert.False(later.IsAlive)
+        GC.KeepAlive(first)
+    End Sub
+
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Shared Function NewService() As WeakReference
+        Return New WeakReference(New Global.EvroRia.EvroRia())
+    End Function
+
+    <Fact>
     Public Sub ConfigureWebserviceWritesAndReadsSettings()
         Dim svc = Client(Of talveno3.iEvroRia)()
         Assert.Equal("OK", svc.configureWebservice(False, "league=7", "CONFIGURATION_CODE_PLACEHOLDER"))

@@ -222,12 +222,16 @@ namespace IHBase
         }
 
         /// <summary>
-        /// Penalties are not named here, so _actionDisplayName keeps any earlier value for them.
+        /// Names the action as DisplayStringMMSS does.
         /// </summary>
         public String DisplayStringPeriod
         {
             get
             {
+                if (GetType() == typeof(PenaltyAction))
+                {
+                    _actionDisplayName = ((PenaltyAction)this).DelayedCall ? "DELAYED P." : "PENALTY";
+                }
                 if (GetType() == typeof(FaceoffAction))
                 {
                     _actionDisplayName = "FACEOFF";

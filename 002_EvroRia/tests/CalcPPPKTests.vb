@@ -53,20 +53,15 @@ Public Class CalcPPPKTests
 
     <Fact>
     Public Sub PowerPlayGoalLeavesAPenaltyOfTheScorersTeamToItsTeam()
-        ' home scores on the power play in the second its own minor is called, then away scores on theirs
-        Dim homeMinor = Penalty(True, 10, 150, 2)
-        Dim cgr = clsFormula.calcPPPK(Report({Penalty(False, 20, 100, 2), homeMinor}, {Goal(True, 150), Goal(False, 200)}), 2, 5)
-        Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.HomeTeam))
-        Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.AwayTeam))
-        Assert.Equal({1, 1}, {cgr.goals(0).gameStrength, cgr.goals(1).gameStrength})
-        Assert.Equal({150, 200}, {homeMinor.calcStartTime, homeMinor.calcEndTime})
-        ' the same with the teams swapped
-        Dim awayMinor = Penalty(False, 20, 150, 2)
-        cgr = clsFormula.calcPPPK(Report({Penalty(True, 10, 100, 2), awayMinor}, {Goal(False, 150), Goal(True, 200)}), 2, 5)
-        Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.HomeTeam))
-        Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.AwayTeam))
-        Assert.Equal({1, 1}, {cgr.goals(0).gameStrength, cgr.goals(1).gameStrength})
-        Assert.Equal({150, 200}, {awayMinor.calcStartTime, awayMinor.calcEndTime})
+        ' one team scores on the power play in the second its own minor is called, then the other on theirs
+        For Each home As Boolean In {True, False}
+            Dim ownMinor = Penalty(home, 10, 150, 2)
+            Dim cgr = clsFormula.calcPPPK(Report({Penalty(Not home, 20, 100, 2), ownMinor}, {Goal(home, 150), Goal(Not home, 200)}), 2, 5)
+            Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.HomeTeam))
+            Assert.Equal({1, 1, 0, 1}, PowerPlay(cgr.AwayTeam))
+            Assert.Equal({1, 1}, {cgr.goals(0).gameStrength, cgr.goals(1).gameStrength})
+            Assert.Equal({150, 200}, {ownMinor.calcStartTime, ownMinor.calcEndTime})
+        Next
     End Sub
 
     <Fact>

@@ -6,7 +6,7 @@ Imports System.ServiceModel
 ''' Int32.MaxValue lifts the serializer's default cap on objects per message, so large reports with
 ''' long action, goal and puck position lists are not rejected for their size.
 ''' </summary>
-<ServiceBehavior(MaxItemsInObjectGraph:=2147483647)>
+<ServiceBehavior(MaxItemsInObjectGraph:=Integer.MaxValue)>
 Public Class EvroRia
     Implements iEvroRia
 
@@ -35,13 +35,11 @@ Public Class EvroRia
 
 
     Public Function getGamesOfLeague(customerID As Integer, userPWD As String, leagueID As Integer) As clsAllGames Implements iEvroRia.getGamesOfLeague
-        Dim games As clsAllGames = New clsAllGames(customerID, userPWD, leagueID)
-        Return games
+        Return New clsAllGames(customerID, userPWD, leagueID)
     End Function
 
     Public Function getGamesOfLeagueDateOnly(customerID As Integer, userPWD As String, leagueID As Integer, datum As String) As clsAllGames Implements iEvroRia.getGamesOfLeagueDateOnly
-        Dim games As clsAllGames = New clsAllGames(customerID, userPWD, leagueID, datum)
-        Return games
+        Return New clsAllGames(customerID, userPWD, leagueID, datum)
     End Function
 
     Public Function getGamesOfLeagueGameDayOnly(customerID As Integer, userPWD As String, leagueID As Integer, gameday As Integer) As List(Of clsSingleGameQuick) Implements iEvroRia.getGamesOfLeagueGameDayOnly
@@ -50,20 +48,17 @@ Public Class EvroRia
 
     Public Function getTeamsOfLeague(customerID As Integer, userPWD As String, leagueID As Integer) As clsAllTeams Implements iEvroRia.getTeamsOfLeague
         ' Selection mode 0 is passed, the same as getTeamsOfLeagueSortable with selectionMode 0.
-        Dim teams As clsAllTeams = New clsAllTeams(customerID, userPWD, 0, leagueID, 0, 0)
-        Return teams
+        Return New clsAllTeams(customerID, userPWD, 0, leagueID, 0, 0)
     End Function
 
     Public Function getTeamsOfLeagueSortable(customerID As Integer, userPWD As String, leagueID As Integer, selectionMode As Integer) As clsAllTeams Implements iEvroRia.getTeamsOfLeagueSortable
-        Dim teams As clsAllTeams = New clsAllTeams(customerID, userPWD, selectionMode, leagueID, 0, 0)
-        Return teams
+        Return New clsAllTeams(customerID, userPWD, selectionMode, leagueID, 0, 0)
     End Function
 
     Public Function getLeagueStandings(customerID As Integer, userPWD As String, divisionID As Integer) As clsAllTeams Implements iEvroRia.getLeagueStandings
         ' Standings use selection mode 1 and pass the division id in the same slot that
         ' getTeamsOfLeagueSortable uses for the league id.
-        Dim teams As clsAllTeams = New clsAllTeams(customerID, userPWD, 1, divisionID, 0, 0)
-        Return teams
+        Return New clsAllTeams(customerID, userPWD, 1, divisionID, 0, 0)
     End Function
 
     Public Function getLeagueTable(customerID As Integer, userPWD As String, divisionID As Integer, gameday As Integer, AllHomeAway As Integer, compareDay As Integer) As List(Of clsSingleTeam) Implements iEvroRia.getLeagueTable
@@ -75,8 +70,7 @@ Public Class EvroRia
     End Function
 
     Public Function getPlayersOfTeamOfLeague(customerID As Integer, userPWD As String, leagueID As Integer, teamID As Integer) As clsAllPlayers Implements iEvroRia.getPlayersOfTeamOfLeague
-        Dim players As clsAllPlayers = New clsAllPlayers(customerID, userPWD, 0, teamID, leagueID, 0)
-        Return players
+        Return New clsAllPlayers(customerID, userPWD, 0, teamID, leagueID, 0)
     End Function
 
     Public Function lastCompletedGameDay(customerID As Integer, userPWD As String, divisionID As Integer) As Integer Implements iEvroRia.lastCompletedGameDay
@@ -108,28 +102,20 @@ Public Class EvroRia
     End Function
 
     Public Function getSinglePlayerDataTopscorer(customerID As Integer, userPWD As String, leagueID As Integer, seasonLimit As Integer, pid As Integer) As clsPlayerHiScore Implements iEvroRia.getSinglePlayerDataTopscorer
-        Dim PlayerScorerData As clsPlayerHiScore
         ' The person's first line in the list of every row, zero games included.
-        PlayerScorerData = makeHiScoreList(customerID, userPWD, leagueID, Integer.MaxValue, seasonLimit, 1, 0).Find(Function(line) line.playerid = pid)
-        Return PlayerScorerData
+        Return makeHiScoreList(customerID, userPWD, leagueID, Integer.MaxValue, seasonLimit, 1, 0).Find(Function(line) line.playerid = pid)
     End Function
 
     Public Function getEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterPhase As String) As List(Of clsEncounterData) Implements iEvroRia.getEncounterData
-        Dim EncounterData As List(Of clsEncounterData)
-        EncounterData = getEncounters("encounterphase = @p1", leagueID, encounterPhase)
-        Return EncounterData
+        Return getEncounters("encounterphase = @p1", leagueID, encounterPhase)
     End Function
 
     Public Function getSingleEncounterData(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As clsEncounterData Implements iEvroRia.getSingleEncounterData
-        Dim EncounterData As clsEncounterData
-        EncounterData = getEncounters("id = @p1", leagueID, encounterID).FirstOrDefault()
-        Return EncounterData
+        Return getEncounters("id = @p1", leagueID, encounterID).FirstOrDefault()
     End Function
 
     Public Function getGamesFromEncounter(customerID As Integer, userPWD As String, leagueID As Integer, encounterID As Integer) As List(Of clsSingleGameQuick) Implements iEvroRia.getGamesFromEncounter
-        Dim EncounterData As List(Of clsSingleGameQuick)
-        EncounterData = getGamesQuick("leagueid = @p0 AND encounterid = @p1", leagueID, encounterID)
-        Return EncounterData
+        Return getGamesQuick("leagueid = @p0 AND encounterid = @p1", leagueID, encounterID)
     End Function
 
     Public Function configureWebservice(lesen As Boolean, daten As String, code As String) As String Implements iEvroRia.configureWebservice
@@ -230,8 +216,7 @@ Public Class EvroRia
         ' One watcher serves every instance, as the cache it clears is shared; the host makes an
         ' instance for each call.
         If watcherEGA IsNot Nothing Then Return
-        Dim path As String = CGR_LOCAL_FILE
-        Dim fi As New FileInfo(path)
+        Dim fi As New FileInfo(CGR_LOCAL_FILE)
         ' The path is used only for its directory. FileSystemWatcher throws ArgumentException if
         ' that directory does not exist, so the service cannot be constructed without it. Only
         ' changes to files ending in -ega.xml are reported.

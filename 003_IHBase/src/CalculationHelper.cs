@@ -46,7 +46,7 @@ namespace IHBase
             {
                 // Example with 1200 s periods: "2130" is 1290 s, and floor(1290 / 1200) + 1 gives
                 // period 2.
-                periodOut = (int)Math.Floor((decimal)totalSeconds / (decimal)gametimeDefinition.PeriodLengthInSeconds)+1;
+                periodOut = (int)Math.Floor((decimal)totalSeconds / gametimeDefinition.PeriodLengthInSeconds)+1;
             }
 
             // Later checks override earlier ones. Unlimited overtime therefore wins over the 99
@@ -58,7 +58,7 @@ namespace IHBase
 
             if (totalSeconds >= totalSecondsRegular && gametimeDefinition.HasUnlimitedOvertime)
             {
-                periodOut = (int)Math.Floor((decimal)(totalSeconds - totalSecondsRegular) / (decimal)gametimeDefinition.OvertimeLengthInSeconds) + 11;
+                periodOut = (int)Math.Floor((decimal)(totalSeconds - totalSecondsRegular) / gametimeDefinition.OvertimeLengthInSeconds) + 11;
             }
 
             // Without game winning shots totalSecondsMax is 999999, so any time past regular play

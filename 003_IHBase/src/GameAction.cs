@@ -515,12 +515,12 @@ namespace IHBase
                 int rinkWidthYards = 60;
                 int rinkHeightYards = 30;
 
-                Point point1 = new Point {X= 4, Y= rinkHeightYards/2 };
-                Point point2 = new Point { X = rinkWidthYards - 4, Y = rinkHeightYards / 2 };
+                Point leftGoal = new Point {X= 4, Y= rinkHeightYards/2 };
+                Point rightGoal = new Point { X = rinkWidthYards - 4, Y = rinkHeightYards / 2 };
 
                 // Dividing by 600.0 keeps the fraction before scaling to yards.
-                double xInYards = RinkXCoord.HasValue ? ((int)RinkXCoord.Value / 600.0)*rinkWidthYards :0;
-                double yInYards = RinkYCoord.HasValue ? ((int)RinkYCoord.Value / 300.0) * rinkHeightYards : 0;
+                double xInYards = RinkXCoord.HasValue ? (RinkXCoord.Value / 600.0)*rinkWidthYards :0;
+                double yInYards = RinkYCoord.HasValue ? (RinkYCoord.Value / 300.0) * rinkHeightYards : 0;
 
                 if(Team == TeamSide.HOME)
                 {
@@ -528,24 +528,24 @@ namespace IHBase
                     {
                         // The home team attacks the right goal when it plays left to right. The
                         // away team mirrors this.
-                        dist = Math.Sqrt(Math.Pow(Math.Abs(xInYards - point2.X), 2) + Math.Pow(Math.Abs(yInYards - point2.Y), 2));
+                        dist = Math.Sqrt(Math.Pow(Math.Abs(xInYards - rightGoal.X), 2) + Math.Pow(Math.Abs(yInYards - rightGoal.Y), 2));
                         
                     }
                     else
                     {
-                        dist = Math.Sqrt(Math.Pow(Math.Abs(xInYards - point1.X), 2) + Math.Pow(Math.Abs(yInYards - point1.Y), 2));
+                        dist = Math.Sqrt(Math.Pow(Math.Abs(xInYards - leftGoal.X), 2) + Math.Pow(Math.Abs(yInYards - leftGoal.Y), 2));
                     }
                 }
                 else if (Team == TeamSide.AWAY)
                 {
                     if (!HomeTeamPlaysFromLeftToRight)
                     {
-                        dist = Math.Sqrt(Math.Pow(Math.Abs(xInYards - point2.X), 2) + Math.Pow(Math.Abs(yInYards - point2.Y), 2));
+                        dist = Math.Sqrt(Math.Pow(Math.Abs(xInYards - rightGoal.X), 2) + Math.Pow(Math.Abs(yInYards - rightGoal.Y), 2));
 
                     }
                     else
                     {
-                        dist = Math.Sqrt(Math.Pow(Math.Abs(xInYards - point1.X), 2) + Math.Pow(Math.Abs(yInYards - point1.Y), 2));
+                        dist = Math.Sqrt(Math.Pow(Math.Abs(xInYards - leftGoal.X), 2) + Math.Pow(Math.Abs(yInYards - leftGoal.Y), 2));
                     }
                 }
 

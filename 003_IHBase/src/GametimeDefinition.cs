@@ -79,26 +79,17 @@ namespace IHBase
                 }
             }
 
-            Gametime gT = new Gametime(period, totalSeconds);
-            return gT;
+            return new Gametime(period, totalSeconds);
         }
 
         public int GetPeriodFromMMSS(string mmss)
         {
-            int periodOut = CalculationHelper.GetPeriodFromMMSS(mmss, this);
-            
-
-
-            return periodOut;
+            return CalculationHelper.GetPeriodFromMMSS(mmss, this);
         }
 
         public int GetAbsoluteSecondsFromMMSS(string mmss)
         {
-            int secondsOut = FromMMSS(mmss).Seconds.Value;
-
-
-
-            return secondsOut;
+            return FromMMSS(mmss).Seconds.Value;
         }
         #endregion
     }

@@ -225,8 +225,6 @@ Public Class clsPuckPosition
     <DataMember()>
     Public Property displayedtype As String
         Get
-            ' This local is always True, so the first branch runs when homeTeamPlayedLeft is True.
-            Dim naechsteMittellinienbewegung As Boolean = True
             Dim beginTimeString As String = ms2mmss(timeBeginMS)
             Dim endTimeString As String
             If timeEndMS = 0 Then
@@ -247,7 +245,7 @@ Public Class clsPuckPosition
             ' same zone number maps to the home offensive zone, and the exit texts are mirrored to
             ' match.
             Select Case homeTeamPlayedLeft
-                Case naechsteMittellinienbewegung
+                Case True
                     linechangeString = ">LEFT2right>"
                     If zone = 0 Then beginZoneString = "homeDEF"
                     If zone = 1 Then beginZoneString = "homeNEU"
@@ -280,7 +278,7 @@ Public Class clsPuckPosition
         End Set
     End Property
     Private Function ms2mmss(ByVal value As Integer) As String
-        Dim nullfull As String
+        Dim minutesString As String
         Dim mm As Integer
         Dim ss As Integer
         ' value / 1000 is a Double. Math.Floor drops the milliseconds, and the result is narrowed
@@ -290,17 +288,17 @@ Public Class clsPuckPosition
         mm = Math.Floor(value / 60)
         ss = value - (mm * 60)
         If mm < 10 Then
-            nullfull = "0" & mm.ToString
+            minutesString = "0" & mm.ToString
         Else
-            nullfull = mm.ToString
+            minutesString = mm.ToString
         End If
-        Dim rightful As String
+        Dim secondsString As String
         If ss < 10 Then
-            rightful = "0" & ss.ToString
+            secondsString = "0" & ss.ToString
         Else
-            rightful = ss.ToString
+            secondsString = ss.ToString
         End If
-        Return nullfull & ":" & rightful
+        Return minutesString & ":" & secondsString
     End Function
     <DataMember()>
     Public exitZone As Integer

@@ -294,9 +294,7 @@ Public Class clsFormula
     ''' </summary>
     Public Shared Function GoalAgainstAverage(goalsAllowed As Integer, secondsPlayed As Integer, ByVal regularGameTime As Integer) As Decimal
         If secondsPlayed = 0 Then Return 0
-        Dim gaa As Decimal
-        gaa = (goalsAllowed * regularGameTime) / secondsPlayed
-        Return gaa
+        Return (goalsAllowed * regularGameTime) / secondsPlayed
     End Function
 
 #End Region

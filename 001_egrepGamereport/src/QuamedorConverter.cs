@@ -70,14 +70,14 @@ namespace e_grep.Gamereport
         /// </summary>
         private static EvroRia.clsThreeStars ToQuamedor(clsThreeStars threeStars)
         {
-            EvroRia.clsThreeStars lostarsBlock = new EvroRia.clsThreeStars();
-            lostarsBlock.firstStarIsHomeTeam = threeStars.firstStarIsHomeTeam;
-            lostarsBlock.firstStarJerseyNr = threeStars.firstStarJerseyNr;
-            lostarsBlock.secondStarIsHomeTeam = threeStars.secondStarIsHomeTeam;
-            lostarsBlock.secondStarJerseyNr = threeStars.secondStarJerseyNr;
-            lostarsBlock.thirdStarIsHomeTeam = threeStars.thirdStarIsHomeTeam;
-            lostarsBlock.thirdStarJerseyNr = threeStars.thirdStarJerseyNr;
-            return lostarsBlock;
+            EvroRia.clsThreeStars stars = new EvroRia.clsThreeStars();
+            stars.firstStarIsHomeTeam = threeStars.firstStarIsHomeTeam;
+            stars.firstStarJerseyNr = threeStars.firstStarJerseyNr;
+            stars.secondStarIsHomeTeam = threeStars.secondStarIsHomeTeam;
+            stars.secondStarJerseyNr = threeStars.secondStarJerseyNr;
+            stars.thirdStarIsHomeTeam = threeStars.thirdStarIsHomeTeam;
+            stars.thirdStarJerseyNr = threeStars.thirdStarJerseyNr;
+            return stars;
         }
 
         /// <summary>
